@@ -1,0 +1,295 @@
+using System;
+using System.Web;
+using System.Web.Security;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using System.Web.UI.WebControls.WebParts;
+using System.Web.UI.HtmlControls;
+using System.IO;
+
+public partial class LanguageChoose : System.Web.UI.UserControl
+{
+    string m_sPath;
+
+    void downloadEULA()
+    {
+        // Any failure while caching the EULA texts is ignored, and the entries that were set
+        // before the failure stay in the cache.
+        try
+        {
+            // For efficiency
+            HttpRuntime.Cache["CON_EULAEn_txt"] = EULAEn_txt.Replace("<br />", "");
+            HttpRuntime.Cache["CON_EULARu_txt"] = EULARu_txt.Replace("<br />", "");
+            HttpRuntime.Cache["CON_EULAPo_txt"] = EULAPo_txt.Replace("<br />", "");
+            HttpRuntime.Cache["CON_EULAGe_txt"] = EULAGe_txt.Replace("<br />", "");
+            HttpRuntime.Cache["CON_EULAIt_txt"] = EULAIt_txt.Replace("<br />", "");
+            HttpRuntime.Cache["CON_EULATu_txt"] = EULATu_txt.Replace("<br />", "");
+        }
+        catch (Exception e)
+        {
+        }
+    }
+
+    public bool downloadLocalization()
+    {
+        string sPath;
+
+        try
+        {
+            // MapPath resolves "./" against the current request's folder, not the folder of this
+            // control.
+            sPath = Server.MapPath("./Localization/mtslocalization_en.txt");
+            TextReader tr = System.IO.File.OpenText(sPath);
+
+            // For efficiency. 
+            HttpRuntime.Cache["mtslocalization_en"] = tr.ReadToEnd();
+            tr.Close();
+
+            sPath = Server.MapPath("./Localization/mtslocalization_ru.txt");
+            tr = System.IO.File.OpenText(sPath);
+
+            // For efficiency. 
+            HttpRuntime.Cache["mtslocalization_ru"] = tr.ReadToEnd();
+            tr.Close();
+
+            sPath = Server.MapPath("./Localization/mtslocalization_po.txt");
+            tr = System.IO.File.OpenText(sPath);
+
+            // For efficiency. 
+            HttpRuntime.Cache["mtslocalization_po"] = tr.ReadToEnd();
+            tr.Close();
+
+            sPath = Server.MapPath("./Localization/mtslocalization_ger.txt");
+            tr = System.IO.File.OpenText(sPath);
+
+            // For efficiency. 
+            HttpRuntime.Cache["mtslocalization_ger"] = tr.ReadToEnd();
+            tr.Close();
+
+            sPath = Server.MapPath("./Localization/mtslocalization_it.txt");
+            tr = System.IO.File.OpenText(sPath);
+
+            // For efficiency. 
+            HttpRuntime.Cache["mtslocalization_it"] = tr.ReadToEnd();
+            tr.Close();
+
+            sPath = Server.MapPath("./Localization/mtslocalization_tu.txt");
+            tr = System.IO.File.OpenText(sPath);
+
+            // For efficiency. 
+            HttpRuntime.Cache["mtslocalization_tu"] = tr.ReadToEnd();
+            tr.Close();
+
+            return true;
+        }
+        catch (Exception e)
+        {
+            // After a failure the method still returns false below, so the caller stops.
+            Classes.Utilities.Logger.GetFileLog("Couldn't load localization files.");
+            Response.Write("<script language=\"javascript\">alert(\"We are sorry; localization files are not availabe. Please try later.\")</script>");
+        }
+
+        return false;
+    }
+
+	protected void Page_Load(object sender, EventArgs e)
+	{
+        // Runs on every load, postbacks included, and overwrites the session value each time.
+        Session["DownloadVersion"] = "version08_07";
+        lblWelcomeTitle.Text = "TALRODEX TOOL MANAGER - RELEASE 07/2008";
+	}
+
+	/// <summary>
+	/// Handles every language button. It compares the sender with each button and uses the plain
+	/// value 0 when no button matches.
+	/// </summary>
+	protected void btn_click(object sender, EventArgs e)
+    {
+        string    optionCookieText;
+        int       positionOfEULA = 0;
+        StreamReader readFile;
+
+        if (sender == btnRus)
+        {
+            optionCookieText = "DualCatalogWithEula:1";
+        }
+
+        else if (sender == btnPor)
+        {
+            optionCookieText = "DualCatalogWithEula:2";
+        }
+
+        else if (sender == btnGer)
+        {
+            optionCookieText = "DualCatalogWithEula:3";
+        }
+
+        else if (sender == btnIta)
+        {
+            optionCookieText = "DualCatalogWithEula:4";
+        }
+
+        else if (sender == btnSpa)
+        {
+            optionCookieText = "DualCatalogWithEula:10"; // Added 26/07/2009.
+        }
+
+        else if (sender == btnTur)
+        {
+            optionCookieText = "DualCatalogWithEula:14"; // Added 31/07/2008. 
+        }
+
+        else
+        {
+            optionCookieText = "DualCatalogWithEula:0";
+        }
+
+        // So as not to download this each time users decline EULA. 
+
+        if (!downloadLocalization())
+            return;
+
+        downloadEULA();
+
+        // This is to store objects and user selectioned languge.
+        if (offlineVersion.Visible == false)
+        {
+            // The cookie name depends on the offline mode, so online and offline choices are
+            // stored separately.
+            CookieDataServer.setCookie("Talrodex", "Site", optionCookieText, 1);
+
+            // This is a relative path and relies on file being served  
+            // from the same directory in which your ASPX page lives.    
+            m_sPath = Server.MapPath("eula_en.txt");
+        }
+
+        else
+        {
+            CookieDataServer.setCookie("offlineSite", "Site", optionCookieText, 1);
+
+            // This is a relative path and relies on file being served  
+            // from the same directory in which your ASPX page lives.    
+
+            m_sPath = Server.MapPath("Readmes/eula_en_offline.txt");
+        }
+
+        // Only English and Russian get their own index; every other language shares index 2.
+        positionOfEULA = sender == btnEng ? 0 :
+                         sender == btnRus ? 1 : 2;
+
+        showEULA(positionOfEULA);
+
+        txtEULA.Visible    = true; //go ahead and show this field
+        btnContinue.Visible = false; //hide the continue button until they agree
+        btnDecline.Visible  = true; //show decline button
+
+        pnlChooseLanguage.Visible = false; //hide language choosing panel
+        lblWelcomeTitle.Visible   = false;
+
+        return;
+    }
+
+    private void showEULA(int index)
+    {
+        // Maps the button index to the same numbers used in the option cookie: 0 becomes 1, 1
+        // becomes 2, 2 becomes 3, and anything above 4 becomes 14.
+        int       positionOfEULA = (index == 0) ? 1 :
+                                   (index == 1) ? 2 :
+                                   (index == 2) ? 3 :
+                                   (index == 3) ? 4 :
+                                   (index == 4) ? 10 :
+                                   14;
+
+        string    Languages = DirectoryList(Server.MapPath("Readmes/"));
+
+        // Takes two characters at offset (positionOfEULA - 1) * 3: position 1 reads from 0,
+        // position 3 reads from 6. The string must reach offset + 2, or Substring throws.
+        string    i         = Languages.Substring((positionOfEULA - 1) * 3, 2);
+
+        // Cuts the path down to a prefix ending in "_" so a language code can be appended, for
+        // example "eula_en.txt" becomes "eula_" and then "eula_" + code + ".txt".
+        if (m_sPath.Contains("eula_en"))
+        {
+            if (m_sPath.Contains(".txt"))
+            {
+                m_sPath = m_sPath.Replace("_en.txt", "_");
+            }
+            else
+            {
+                m_sPath = m_sPath.Replace("_en", "_");
+            }
+        }
+        else if (m_sPath.Contains("eula_ru"))
+        {
+            m_sPath = m_sPath.Replace("_ru.txt", "_");
+        }
+        else
+        {
+            m_sPath = m_sPath.Replace(".txt", "_");
+        }
+
+        if (!File.Exists(m_sPath + i + ".txt"))
+            m_sPath = m_sPath + i + ".txt";
+        else
+            m_sPath = m_sPath + i + ".txt"; 
+        
+        // Throws if the built file name does not exist, since nothing above handles that case.
+        txtEULA.Text = File.ReadAllText(m_sPath);
+
+        return;
+    }
+
+    private string DirectoryList(string sDir)
+    {
+        string[] Directorys;
+        string   Directory;
+        string   Language;
+
+        // For Directorys array. 
+        Directorys = System.IO.Directory.GetDirectories(sDir);
+
+        // The loop returns on its first pass, so only one folder is ever read.
+        foreach (string dir in Directorys)
+        {
+
+            Directory = Path.GetFileName(dir);
+
+            // Takes the first three characters of the first subfolder's name; a name shorter than
+            // three characters makes Substring throw.
+            Language  = Directory.Substring(0, 3);
+            return Language;
+        }
+
+        // Default EULA in English. 
+        return "101";
+    }
+
+    /// <summary>
+    /// this button is depricated.  when they click Accept on the EULA, we take 'em to the action page
+    /// </summary>    
+    protected void btnContinue_Click(object sender, EventArgs e)
+    {
+        Server.Transfer("MainMenu.aspx");
+    }
+
+    /// <summary>
+    /// When user declines the Eula, just send 'em back to the quote page
+    /// </summary>
+    protected void btnDecline_Click(object sender, EventArgs e)
+    {
+
+        // The cookie is written before the redirect so it is sent with that response.
+        CookieDataServer.setCookie("MachineQuote", "Options", "DualCatalog:0", 2);
+
+        pnlChooseLanguage.Visible = true; //show our language panel
+        txtEULA.Visible = false;
+        lblWelcomeTitle.Visible = true;
+
+        btnContinue.Visible = false;
+        btnDecline.Visible = false;
+
+        // Response.Redirect ends this response, so the visibility changes above are not rendered
+        // in it.
+        Response.Redirect("pages/");
+    }
+}
