@@ -8,36 +8,14 @@ using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using myLornedorClassLibrary.XMLSettings;
-using Utilities;
 
 /// <summary>
 /// First page of the catalogue: shows twelve language buttons, then the usage terms in the chosen
 /// language with continue and decline buttons.
 /// </summary>
-public class LanguageChoose : System.Web.UI.UserControl
+public partial class LanguageChoose : System.Web.UI.UserControl
 {
     private bool isCPT_Mode;
-    protected System.Web.UI.WebControls.Label lblGGG;
-    protected System.Web.UI.WebControls.Label lblWelcomeTitle;
-    protected System.Web.UI.WebControls.Label lblInsructions;
-    protected System.Web.UI.WebControls.ImageButton btnEng;
-    protected System.Web.UI.WebControls.ImageButton btnRus;
-    protected System.Web.UI.WebControls.ImageButton btnKor;
-    protected System.Web.UI.WebControls.ImageButton btnPor;
-    protected System.Web.UI.WebControls.ImageButton btnGer;
-    protected System.Web.UI.WebControls.ImageButton btnJap;
-    protected System.Web.UI.WebControls.ImageButton btnIta;
-    protected System.Web.UI.WebControls.ImageButton btnSpa;
-    protected System.Web.UI.WebControls.ImageButton btnChi;
-    protected System.Web.UI.WebControls.ImageButton btnFre;
-    protected System.Web.UI.WebControls.ImageButton btnPol;
-    protected System.Web.UI.WebControls.ImageButton btnTur;
-    protected System.Web.UI.WebControls.Panel pnlChooseLanguage;
-    protected System.Web.UI.WebControls.TextBox txtEULA;
-    protected System.Web.UI.WebControls.ImageButton btnDecline;
-    protected System.Web.UI.WebControls.ImageButton btnContinue;
-    protected System.Web.UI.HtmlControls.HtmlGenericControl offlineVersion;
-    protected System.Web.UI.WebControls.Label lblCreator;
     public bool IsCPT_Mode
     {
         get
@@ -52,6 +30,8 @@ public class LanguageChoose : System.Web.UI.UserControl
     }
     protected void Page_Load(object sender, EventArgs e)
     {
+        // Runs on every load, postbacks included, and overwrites the session value each time.
+        Session["DownloadVersion"] = "version08_07";
         // Only the exact string "true" hides the offline-version block; a missing key or other
         // casing leaves it shown.
         if (ConfigurationManager.AppSettings["Standalone"] == "true")
@@ -60,28 +40,28 @@ public class LanguageChoose : System.Web.UI.UserControl
         }
         ((CNCMaster)Page.Master).HideFooter();
         #region Apply image hover
-        Utilities.Utilities.ApplyImageHover(this.btnEng);
-        Utilities.Utilities.ApplyImageHover(this.btnRus);
-        Utilities.Utilities.ApplyImageHover(this.btnKor);
-        Utilities.Utilities.ApplyImageHover(this.btnPor);
-        Utilities.Utilities.ApplyImageHover(this.btnGer);
-        Utilities.Utilities.ApplyImageHover(this.btnJap);
-        Utilities.Utilities.ApplyImageHover(this.btnIta);
-        Utilities.Utilities.ApplyImageHover(this.btnSpa);
-        Utilities.Utilities.ApplyImageHover(this.btnChi);
-        Utilities.Utilities.ApplyImageHover(this.btnFre);
-        Utilities.Utilities.ApplyImageHover(this.btnPol);
-        Utilities.Utilities.ApplyImageHover(this.btnTur);
-        Utilities.Utilities.ApplyImageHover(this.btnDecline);
-        Utilities.Utilities.ApplyImageHover(this.btnContinue); 
+        Utilities.ApplyImageHover(this.btnEng);
+        Utilities.ApplyImageHover(this.btnRus);
+        Utilities.ApplyImageHover(this.btnKor);
+        Utilities.ApplyImageHover(this.btnPor);
+        Utilities.ApplyImageHover(this.btnGer);
+        Utilities.ApplyImageHover(this.btnJap);
+        Utilities.ApplyImageHover(this.btnIta);
+        Utilities.ApplyImageHover(this.btnSpa);
+        Utilities.ApplyImageHover(this.btnChi);
+        Utilities.ApplyImageHover(this.btnFre);
+        Utilities.ApplyImageHover(this.btnPol);
+        Utilities.ApplyImageHover(this.btnTur);
+        Utilities.ApplyImageHover(this.btnDecline);
+        Utilities.ApplyImageHover(this.btnContinue); 
         #endregion
-        lblWelcomeTitle.Text = Utilities.Utilities.GetLanguageText("WelcomeMessage");
-        lblInsructions.Text = Utilities.Utilities.GetLanguageText("LangChoose");
+        lblWelcomeTitle.Text = Utilities.GetLanguageText("WelcomeMessage");
+        lblInsructions.Text = Utilities.GetLanguageText("LangChoose");
         // Passed on every load, so the mode set by the host page before Page_Load is what takes
         // effect.
-        Utilities.Utilities.SetCPT_Mode(this.IsCPT_Mode);
+        Utilities.SetCPT_Mode(this.IsCPT_Mode);
 
-        lblCreator.Text = Utilities.Utilities.GetLanguageText("creator");
+        lblCreator.Text = Utilities.GetLanguageText("creator");
     }
     protected void btn_click(object sender,
            System.Web.UI.ImageClickEventArgs e)
@@ -131,8 +111,8 @@ public class LanguageChoose : System.Web.UI.UserControl
             }
             // Applying the language first lets the terms text below be read from the session
             // settings in that language.
-            Utilities.Utilities.ApplyChosenLanguage(selectedLanguage);
-            lblWelcomeTitle.Text = Utilities.Utilities.GetLanguageText("WelcomeMessage");            
+            Utilities.ApplyChosenLanguage(selectedLanguage);
+            lblWelcomeTitle.Text = Utilities.GetLanguageText("WelcomeMessage");            
         }
         // When no settings are in session, the terms stay hidden and the language panel stays
         // visible.
@@ -171,8 +151,18 @@ public class LanguageChoose : System.Web.UI.UserControl
     }
     protected void btnDecline_Click(object sender, EventArgs e)
     {
+        // The cookie is written before the redirect so it is sent with that response.
+        CookieDataServer.setCookie("MachineQuote", "Options", "DualCatalog:0", 2);
+
+        pnlChooseLanguage.Visible = true; //show our language panel
+        txtEULA.Visible = false;
+        lblWelcomeTitle.Visible = true;
+
+        btnContinue.Visible = false;
+        btnDecline.Visible = false;
+
         // Declining goes back to the language choice page rather than on to the main menu.
-        string url = Utilities.Utilities.GetLanguageChoosePage();
+        string url = Utilities.GetLanguageChoosePage();
         Response.Redirect(url);
     }
     #region AppBlock Properties

@@ -11,6 +11,14 @@ public partial class LanguageChoose : System.Web.UI.UserControl
 {
     string m_sPath;
 
+    // Resource texts of the usage terms; this code does not hold them.
+    string EULAEn_txt = string.Empty;
+    string EULARu_txt = string.Empty;
+    string EULAPo_txt = string.Empty;
+    string EULAGe_txt = string.Empty;
+    string EULAIt_txt = string.Empty;
+    string EULATu_txt = string.Empty;
+
     void downloadEULA()
     {
         // Any failure while caching the EULA texts is ignored, and the entries that were set
@@ -91,13 +99,6 @@ public partial class LanguageChoose : System.Web.UI.UserControl
 
         return false;
     }
-
-	protected void Page_Load(object sender, EventArgs e)
-	{
-        // Runs on every load, postbacks included, and overwrites the session value each time.
-        Session["DownloadVersion"] = "version08_07";
-        lblWelcomeTitle.Text = "TALRODEX TOOL MANAGER - RELEASE 07/2008";
-	}
 
 	/// <summary>
 	/// Handles every language button. It compares the sender with each button and uses the plain
@@ -262,34 +263,5 @@ public partial class LanguageChoose : System.Web.UI.UserControl
 
         // Default EULA in English. 
         return "101";
-    }
-
-    /// <summary>
-    /// this button is depricated.  when they click Accept on the EULA, we take 'em to the action page
-    /// </summary>    
-    protected void btnContinue_Click(object sender, EventArgs e)
-    {
-        Server.Transfer("MainMenu.aspx");
-    }
-
-    /// <summary>
-    /// When user declines the Eula, just send 'em back to the quote page
-    /// </summary>
-    protected void btnDecline_Click(object sender, EventArgs e)
-    {
-
-        // The cookie is written before the redirect so it is sent with that response.
-        CookieDataServer.setCookie("MachineQuote", "Options", "DualCatalog:0", 2);
-
-        pnlChooseLanguage.Visible = true; //show our language panel
-        txtEULA.Visible = false;
-        lblWelcomeTitle.Visible = true;
-
-        btnContinue.Visible = false;
-        btnDecline.Visible = false;
-
-        // Response.Redirect ends this response, so the visibility changes above are not rendered
-        // in it.
-        Response.Redirect("pages/");
     }
 }

@@ -97,7 +97,7 @@ public partial class MainMenu : System.Web.UI.Page
     {
         Session["currPage"] = "Main";
 
-        Response.Redirect("pages/ToolRecomendation.aspx");
+        Response.Redirect("ToolRecommed.aspx");
     }
 
     protected void btnMillThreadInfo_click(object sender, EventArgs e)
@@ -106,12 +106,12 @@ public partial class MainMenu : System.Web.UI.Page
         CookieDataServer.setCookie("MachineSetUp", "optionalColumns", "0", 14);
         Session["showOptional"] = false;
 
-        Response.Redirect("pages/ThreadInfo.aspx");
+        Response.Redirect("MillThreadInfo.aspx");
     }
 
     protected void btnAbout_click(object sender, EventArgs e)
     {
-        Response.Redirect("pages/AboutITM.aspx");
+        Response.Redirect("AboutTalrodex.aspx");
     }
 
     protected void btnToolSearch_click(object sender, EventArgs e)
@@ -119,6 +119,6 @@ public partial class MainMenu : System.Web.UI.Page
         Session["Theater"] = "CS";
         Session["currPage"] = "Main";
 
-        Response.Redirect("pages/cutSearch.aspx");
+        Response.Redirect("cutSearch.aspx");
     }
 }

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeFile="TechnicalSupport.aspx.cs" Inherits="TechnicalSupport" EnableEventValidation="false" %>
+<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeBehind="TechnicalSupport.aspx.cs" Inherits="TechnicalSupport" EnableEventValidation="false" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="MainContent" Runat="Server">
 <div style="margin-top: -15px;">
  

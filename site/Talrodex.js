@@ -1,0 +1,17 @@
+// Client functions of the catalogue's pages.
+
+// Shows the help text of the clicked control (its help_text attribute, filled by the master page
+// from the key in its sk attribute).
+function HelpClick(sender) {
+    var text = sender.getAttribute("help_text");
+    if (text && text.length > 0)
+        alert(text);
+}
+
+// Calls the handler on every click in the document.
+function AddClickListener(handler) {
+    if (document.addEventListener)
+        document.addEventListener("click", handler, false);
+    else
+        document.attachEvent("onclick", handler);
+}
