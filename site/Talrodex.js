@@ -15,3 +15,14 @@ function AddClickListener(handler) {
     else
         document.attachEvent("onclick", handler);
 }
+
+// About pages, mill-thread info and animation
+
+// Tool recommendation and catalogue
+
+// Tool details and tool search
+
+// CNC post processor
+
+// System requirements and program settings
+
