@@ -26,3 +26,15 @@ function AddClickListener(handler) {
 
 // System requirements and program settings
 
+// Enables the chamfer box (beside the check box) while the chamfer check box is ticked.
+function checkChm(sender) {
+    var box = document.getElementById(sender.id.replace("CheckBoxCham", "txtChamf"));
+    box.disabled = !sender.checked;
+}
+
+// Marks the chamfer box pink unless it holds a number above 0 up to chamMaxNum (set by the page).
+function validateCham(sender) {
+    var value = Number(sender.value);
+    sender.style.background = (sender.value == "" || isNaN(value) || value <= 0 || value > chamMaxNum) ? "Pink" : "White";
+}
+

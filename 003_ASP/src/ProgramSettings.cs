@@ -6,7 +6,6 @@ using System.Data.OleDb;
 using System.Threading;
 using System.Web.SessionState;
 using myLornedorClassLibrary.Tools;
-using threads.App_Code;
 using myLornedorClassLibrary.Data;
 
 public class ProgramSettings : System.Web.UI.Page, System.Web.SessionState.IRequiresSessionState

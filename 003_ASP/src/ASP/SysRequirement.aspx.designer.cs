@@ -1,5 +1,4 @@
 namespace ASP {
-    using System.Web.HtmlControls;
     using System.Web.Profile;
     using System.Web.Security;
     using System.Web.SessionState;
@@ -546,6 +545,7 @@ namespace ASP {
             @__ctrl.ApplyStyleSheetSkin(this);
             @__ctrl.ID = "btnNext";
             @__ctrl.ImageUrl = "Graphics_Data/btns/eng/next_R.gif";
+            @__ctrl.AlternateText = "Next";
             @__ctrl.Click += new global::System.Web.UI.ImageClickEventHandler(this.btnNext_Click);
             return @__ctrl;
         }
