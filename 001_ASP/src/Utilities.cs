@@ -20,8 +20,8 @@ public static class Utilities
     }
 
     /// <summary>
-    /// The text of the key in the chosen language (English until a language is chosen); "" for a
-    /// key the settings do not hold.
+    /// The text of the key in the chosen language (English until a language is chosen, and for a
+    /// key the language does not hold); "" for a key that English does not hold either.
     /// </summary>
     public static string GetLanguageText(string key)
     {
@@ -31,8 +31,16 @@ public static class Utilities
             ApplyChosenLanguage(Languages.ENGLISH);
             lang = (Settings)HttpContext.Current.Session["lang"];
         }
+        if (lang.Items[key] == null)
+        {
+            if (english == null)
+                english = new Settings(HttpRuntime.AppDomainAppPath + "Settings/" + Languages.ENGLISH.ToString() + ".xml");
+            return Convert.ToString(english.Items[key]);
+        }
         return Convert.ToString(lang.Items[key]);
     }
+
+    private static Settings english;
 
     /// <summary>
     /// Loads the settings file of the language (Settings\LANGUAGE.xml under the site root) into

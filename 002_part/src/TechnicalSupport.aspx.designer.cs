@@ -1,0 +1,3 @@
+public partial class TechnicalSupport {
+    protected global::System.Web.UI.WebControls.Label lblTech;
+}
