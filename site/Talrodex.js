@@ -17,6 +17,10 @@ function AddClickListener(handler) {
 }
 
 // About pages, mill-thread info and animation
+// Shows the movie in the page's flashcontent element.
+function RegisterFlashMovie(path, width, height, id, version, bgcolor) {
+    new SWFObject(path, id, width, height, version, bgcolor).write("flashcontent");
+}
 
 // Tool recommendation and catalogue
 

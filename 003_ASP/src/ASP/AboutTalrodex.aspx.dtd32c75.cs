@@ -95,6 +95,7 @@ namespace ASP
             @__ctrl.ApplyStyleSheetSkin(this);
             @__ctrl.ID = "btnThreadInfo";
             @__ctrl.ImageUrl = "Graphics_Data/btns/eng/moreInfo_R.gif";
+            @__ctrl.AlternateText = "More Info";
             // The handler is wired here in the control tree, so it fires only if the control
             // exists before postback data is processed.
             @__ctrl.Click += new System.Web.UI.ImageClickEventHandler(this.btnThreadInfo_Click);

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeFile="AboutSolidCarbride.aspx.cs" Inherits="AboutSolidCarbride" Title="About Mill-Thread Solid Carbride" EnableEventValidation="false" %>
+<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeBehind="AboutSolidCarbride.aspx.cs" Inherits="AboutSolidCarbride" Title="About Mill-Thread Solid Carbride" EnableEventValidation="false" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="MainContent" Runat="Server">
 	
 	<div style="position:absolute; left:0.5%; top:0%; ">
@@ -8,6 +8,6 @@
 	</div>
 	
 	<div style="position:absolute; top:92%; left:0.5%; ">
-		<asp:ImageButton ID="btnAnimation" runat="server" ImageUrl="Graphics_Data/btns/eng/About_3d_R.gif" OnClick="btnAnimation_Click" />	
+		<asp:ImageButton ID="btnAnimation" runat="server" ImageUrl="Graphics_Data/btns/eng/About_3d_R.gif" AlternateText="3D Animation" OnClick="btnAnimation_Click" />	
 	</div>
 </asp:Content>

@@ -1,0 +1,3 @@
+public partial class AboutMiniMill {
+    protected global::System.Web.UI.WebControls.ImageButton btnAnimation;
+}

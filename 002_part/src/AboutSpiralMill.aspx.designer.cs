@@ -1,0 +1,3 @@
+public partial class AboutSpiralMill {
+    protected global::System.Web.UI.WebControls.ImageButton btnAnimation;
+}

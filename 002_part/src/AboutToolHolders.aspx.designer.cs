@@ -1,0 +1,4 @@
+public partial class AboutToolHolders {
+    protected global::System.Web.UI.WebControls.ImageButton btnAnimationHolder;
+    protected global::System.Web.UI.WebControls.ImageButton btnAnimation;
+}
