@@ -81,7 +81,7 @@ public class Browser
             if (chosen != null) fields[select.Groups[1].Value] = Attr(chosen, "value");
         }
         foreach (Match area in Regex.Matches(Html, "<textarea[^>]*name=\"([^\"]*)\"[^>]*>(.*?)</textarea>", RegexOptions.Singleline))
-            fields[area.Groups[1].Value] = HttpUtility.HtmlDecode(area.Groups[2].Value.TrimStart('\r', '\n'));
+            fields[area.Groups[1].Value] = HttpUtility.HtmlDecode(area.Groups[2].Value.TrimStart('\r', '\n', '\t'));
         fields["__EVENTTARGET"] = "";
         return fields;
     }
