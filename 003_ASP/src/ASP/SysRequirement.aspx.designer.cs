@@ -11,7 +11,7 @@ namespace ASP {
     /// sysrequirement_aspx
     /// </summary>
     [global::System.Runtime.CompilerServices.CompilerGlobalScopeAttribute()]
-    public class sysrequirement_aspx : global::SysRequirement, System.Web.IHttpHandler {
+    public class sysrequirement_aspx : global::SysRequirement, System.Web.SessionState.IRequiresSessionState, System.Web.IHttpHandler {
         
         private static bool __initialized;
         
