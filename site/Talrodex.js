@@ -20,6 +20,45 @@ function AddClickListener(handler) {
 
 // Tool recommendation and catalogue
 
+// Shows the element when every one of the fields has text, and hides it otherwise.
+function ShowIfNotEmpty(fieldIds, targetId) {
+    var show = true;
+    for (var i = 0; i < fieldIds.length; i++) {
+        var field = document.getElementById(fieldIds[i]);
+        if (!field || field.value.length == 0)
+            show = false;
+    }
+    var target = document.getElementById(targetId);
+    if (target)
+        target.style.display = show ? "" : "none";
+}
+
+// Gives the grid's header row the class.
+function MakeStaticHeader(gridId, headerClass) {
+    var grid = document.getElementById(gridId);
+    if (grid && grid.rows.length > 0)
+        grid.rows[0].className = headerClass;
+}
+
+// Scrolls the grid's data row (0 = the first row under the header) into view, once the page has
+// loaded.
+function JumpToRow(rowIndex, gridId) {
+    var grid = document.getElementById(gridId);
+    if (!grid) {
+        window.addEventListener("load", function () { JumpToRow(rowIndex, gridId); }, false);
+        return;
+    }
+    if (rowIndex >= 0 && rowIndex + 1 < grid.rows.length)
+        grid.rows[rowIndex + 1].scrollIntoView(false);
+}
+
+// Change handler of the catalogue's family list: selects the family in the combo and posts back.
+function SelectToolFamily(value) {
+    var combo = document.getElementById(_toolFamiliesComboId);
+    combo.value = value;
+    __doPostBack(combo.name, "");
+}
+
 // Tool details and tool search
 
 // CNC post processor

@@ -13,8 +13,6 @@ using System.Web.UI.HtmlControls;
 using System.Web.Configuration;
 using System.Globalization;
 
-using Utilities;
-using TalrodexData;
 using myLornedorClassLibrary;
 using myLornedorClassLibrary.Data;
 using myLornedorClassLibrary.modMain;
@@ -866,7 +864,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                 {
                     Session["length_inch"] = 1;
                 }
-                Response.Redirect("newcatalog.aspx");
+                Response.Redirect("NewCatalog.aspx");
             }
             else
             {
