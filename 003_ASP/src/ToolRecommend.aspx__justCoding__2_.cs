@@ -852,7 +852,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                 Session["tool_recommend_TPI"] = cmbTPI.SelectedIndex;
                 Session["tool_recommend_InEx"] = cmbInEx.SelectedIndex;
 
-                Session["showCatalogBtn"] = 0;
+                Session["showCatalogBtn"] = 1;
                 Session["Dval"] = txtDiameter.Text;
                 Session["Lval"] = txtLength.Text;
 
