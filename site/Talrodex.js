@@ -52,6 +52,11 @@ function JumpToRow(rowIndex, gridId) {
         grid.rows[rowIndex + 1].scrollIntoView(false);
 }
 
+// True when the text ends with the suffix.
+function EndsWith(text, suffix) {
+    return text.length >= suffix.length && text.substring(text.length - suffix.length) == suffix;
+}
+
 // Change handler of the catalogue's family list: selects the family in the combo and posts back.
 function SelectToolFamily(value) {
     var combo = document.getElementById(_toolFamiliesComboId);
