@@ -175,7 +175,7 @@ public partial class NewCatalog : Page
         e.Row.Cells[1].Attributes.Add("style", "white-space: nowrap;");
     }
 
-    protected void Page_UnLoad(object sender, System.EventArgs e)
+    protected void Page_Unload(object sender, System.EventArgs e)
     {
         // The reader bound to the combo in Page_Load is not closed there, so it is released at the
         // end of the request.

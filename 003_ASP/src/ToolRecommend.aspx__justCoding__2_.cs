@@ -260,7 +260,7 @@ public partial class ToolRecommed : System.Web.UI.Page
     }
 
 
-    protected void Page_UnLoad(object sender, EventArgs e)
+    protected void Page_Unload(object sender, EventArgs e)
     {
         CloseConnection();
     }
