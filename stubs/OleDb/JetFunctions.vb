@@ -1,5 +1,6 @@
 ' Part of the stand-in for System.Data.OleDb over Mono.Data.Sqlite: the Jet SQL functions that
-' this program's SQL uses and SQLite lacks, registered as SQLite functions.
+' this program's SQL uses and SQLite lacks, registered as SQLite functions, and the rewriting of
+' their calls into a form SQLite parses.
 
 Namespace Global.System.Data.OleDb
 
@@ -12,6 +13,14 @@ Namespace Global.System.Data.OleDb
             SqliteFunction.RegisterFunction(GetType(JetRight))
             _registered = True
         End Sub
+
+        ''' <summary>
+        ''' The SQL text as SQLite takes it. RIGHT is a keyword in SQLite (RIGHT JOIN), so a call
+        ''' Right(...) is written with the name quoted: "Right"(...).
+        ''' </summary>
+        Friend Function ToSqliteSql(ByVal sql As String) As String
+            Return Text.RegularExpressions.Regex.Replace(sql, "\bRight\s*\(", """Right""(", Text.RegularExpressions.RegexOptions.IgnoreCase)
+        End Function
 
     End Module
 

@@ -81,7 +81,7 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>The same command as a SQLite command on the connection's SQLite connection.</summary>
         Friend Function ToSqlite() As SqliteCommand
-            Dim cmd As New SqliteCommand(_commandText, _connection.Inner)
+            Dim cmd As New SqliteCommand(JetFunctions.ToSqliteSql(_commandText), _connection.Inner)
             For Each value As Object In _parameters.Values
                 ' A parameter without a name is bound to the next "?" in the text.
                 Dim p As New SqliteParameter()

@@ -5,7 +5,8 @@ Namespace Global.System.Data.OleDb
 
     ''' <summary>
     ''' A connection to the SQLite file named by the Data Source part of an OLE DB connection
-    ''' string. Backslashes in that path are turned into slashes.
+    ''' string. Backslashes in that path are turned into slashes. As with Jet, a missing file is
+    ''' an error (SQLite would otherwise make an empty one).
     ''' </summary>
     Public Class OleDbConnection
         Implements IDisposable
@@ -42,7 +43,7 @@ Namespace Global.System.Data.OleDb
 
         Public Sub Open()
             If _inner Is Nothing Then
-                _inner = New SqliteConnection("Data Source=" & DataSourceOf(_connectionString) & ";Version=3")
+                _inner = New SqliteConnection("Data Source=" & DataSourceOf(_connectionString) & ";Version=3;FailIfMissing=True")
             End If
             _inner.Open()
         End Sub

@@ -5,12 +5,13 @@ Namespace modMain
     Public Module mainFun
 
         ''' <summary>
-        ''' mm to inch, rounded to digits decimals. Math.Round rounds halves to even. Without
-        ''' digits the full value is kept (15 is the most Math.Round takes).
+        ''' mm to inch, rounded to digits decimals (Math.Round: halves to even). Without digits the
+        ''' value is not rounded.
         ''' </summary>
         ''' <param name="mm">a length in mm</param>
         ''' <param name="digits">decimals to keep, 0 to 15</param>
-        Public Function CInch(ByVal mm As Double, Optional ByVal digits As Integer = 15) As Double
+        Public Function CInch(ByVal mm As Double, Optional ByVal digits As Integer = -1) As Double
+            If digits < 0 Then Return mm / 25.4
             Return Math.Round(mm / 25.4, digits)
         End Function
 
@@ -19,7 +20,8 @@ Namespace modMain
         ''' </summary>
         ''' <param name="inch">a length in inches</param>
         ''' <param name="digits">decimals to keep, 0 to 15</param>
-        Public Function CMm(ByVal inch As Double, Optional ByVal digits As Integer = 15) As Double
+        Public Function CMm(ByVal inch As Double, Optional ByVal digits As Integer = -1) As Double
+            If digits < 0 Then Return inch * 25.4
             Return Math.Round(inch * 25.4, digits)
         End Function
 
