@@ -66,7 +66,8 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Function ExecuteReader(ByVal behavior As CommandBehavior) As OleDbDataReader
-            Return New OleDbDataReader(ToSqlite().ExecuteReader(behavior))
+            Dim cmd As SqliteCommand = ToSqlite()
+            Return New OleDbDataReader(cmd.ExecuteReader(behavior), cmd)
         End Function
 
         ''' <summary>The first column of the first row; Nothing when there is no row.</summary>

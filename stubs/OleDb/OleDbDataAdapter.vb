@@ -19,13 +19,13 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Function Fill(ByVal dataSet As DataSet, ByVal srcTable As String) As Integer
-            Using adapter As New SqliteDataAdapter(_command.ToSqlite())
+            Using cmd As SqliteCommand = _command.ToSqlite(), adapter As New SqliteDataAdapter(cmd)
                 Return adapter.Fill(dataSet, srcTable)
             End Using
         End Function
 
         Public Function Fill(ByVal dataSet As DataSet) As Integer
-            Using adapter As New SqliteDataAdapter(_command.ToSqlite())
+            Using cmd As SqliteCommand = _command.ToSqlite(), adapter As New SqliteDataAdapter(cmd)
                 Return adapter.Fill(dataSet)
             End Using
         End Function

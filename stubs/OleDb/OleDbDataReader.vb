@@ -11,21 +11,25 @@ Namespace Global.System.Data.OleDb
         Inherits Common.DbDataReader
 
         Private ReadOnly _reader As SqliteDataReader
+        Private ReadOnly _command As SqliteCommand
 
-        Friend Sub New(ByVal reader As SqliteDataReader)
+        Friend Sub New(ByVal reader As SqliteDataReader, ByVal command As SqliteCommand)
             _reader = reader
+            _command = command
         End Sub
 
         Public Overrides Function Read() As Boolean
             Return _reader.Read()
         End Function
 
+        ''' <summary>Closes the SQLite reader and frees the SQLite command made for it.</summary>
         Public Overrides Sub Close()
             _reader.Close()
+            _command.Dispose()
         End Sub
 
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-            If disposing Then _reader.Close()
+            If disposing Then Close()
             MyBase.Dispose(disposing)
         End Sub
 

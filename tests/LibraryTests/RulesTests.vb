@@ -39,7 +39,7 @@ Public Class RulesTests
     <Theory>
     <InlineData("C12 G60", "", "mm", 10, 13.2, 1, 2, True)>
     <InlineData("C12 G60", "", "mm", 10, 13.1, 1, 2, False)>
-    <InlineData("C12 G60" & vbCrLf, "", "mm", 10, 13.1, 1, 2, False)>
+    <InlineData("C12 G60" & vbCrLf, "", "mm", 10, 13.3, 1, 2, True)>
     <InlineData("OTHER", "", "mm", 10, 13.3, 1, 2, False)>
     <InlineData("OTHER", "", "mm", 10, 12.7, 2, 16, True)>
     <InlineData("OTHER", "", "inch", 25.4, 1.11, 2, 16, True)>
