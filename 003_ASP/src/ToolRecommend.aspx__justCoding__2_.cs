@@ -13,8 +13,6 @@ using System.Web.UI.HtmlControls;
 using System.Web.Configuration;
 using System.Globalization;
 
-using Utilities;
-using TalrodexData;
 using myLornedorClassLibrary;
 using myLornedorClassLibrary.Data;
 using myLornedorClassLibrary.modMain;
@@ -262,7 +260,7 @@ public partial class ToolRecommed : System.Web.UI.Page
     }
 
 
-    protected void Page_UnLoad(object sender, EventArgs e)
+    protected void Page_Unload(object sender, EventArgs e)
     {
         CloseConnection();
     }
@@ -854,7 +852,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                 Session["tool_recommend_TPI"] = cmbTPI.SelectedIndex;
                 Session["tool_recommend_InEx"] = cmbInEx.SelectedIndex;
 
-                Session["showCatalogBtn"] = 0;
+                Session["showCatalogBtn"] = 1;
                 Session["Dval"] = txtDiameter.Text;
                 Session["Lval"] = txtLength.Text;
 
@@ -866,7 +864,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                 {
                     Session["length_inch"] = 1;
                 }
-                Response.Redirect("newcatalog.aspx");
+                Response.Redirect("NewCatalog.aspx");
             }
             else
             {

@@ -66,7 +66,8 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Function ExecuteReader(ByVal behavior As CommandBehavior) As OleDbDataReader
-            Return New OleDbDataReader(ToSqlite().ExecuteReader(behavior))
+            Dim cmd As SqliteCommand = ToSqlite()
+            Return New OleDbDataReader(cmd.ExecuteReader(behavior), cmd)
         End Function
 
         ''' <summary>The first column of the first row; Nothing when there is no row.</summary>
@@ -81,7 +82,7 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>The same command as a SQLite command on the connection's SQLite connection.</summary>
         Friend Function ToSqlite() As SqliteCommand
-            Dim cmd As New SqliteCommand(_commandText, _connection.Inner)
+            Dim cmd As New SqliteCommand(JetFunctions.ToSqliteSql(_commandText), _connection.Inner)
             For Each value As Object In _parameters.Values
                 ' A parameter without a name is bound to the next "?" in the text.
                 Dim p As New SqliteParameter()
