@@ -101,6 +101,7 @@ public class SettingsTests
     {
         // Austenitic stainless steel (Materials 5): pitch 1.5 < 1.75 reads P_1_75 = 2 passes.
         var b = ToSysRequirement("1", "5");
+        b.Change("cmbCncControl", "4");
         b.ClickImage("btnNext");
         Assert.EndsWith("/ProgramSettings.aspx", b.Url.AbsolutePath);
         Assert.Equal("2", b.Value("ddlRadialPass"));
@@ -109,6 +110,8 @@ public class SettingsTests
         Assert.False(Hidden(b, "txtSecond"));
         Assert.True(Hidden(b, "txtThird"));
         Assert.Equal(cycleTime * 2, double.Parse(b.Value("txtCycleTime"), Inv), 6);
+        // Control 4 is of type Mazak-ISO: D is the tool length offset H (1) + 100.
+        Assert.Equal("101", b.Value("txtD"));
 
         b.Change("ddlRadialPass", "3");
         Assert.Equal(new[] { "65", "90", "100" }, new[] { b.Value("txtFirst"), b.Value("txtSecond"), b.Value("txtThird") });
@@ -120,7 +123,7 @@ public class SettingsTests
 
         b.Get("ProgramSettings.aspx");
         Assert.Equal("3", b.Value("ddlRadialPass"));
-        Assert.Equal(new[] { "60", "90", "100", "7", "2", "1", "12.5", "0", "5" },
+        Assert.Equal(new[] { "60", "90", "100", "7", "2", "101", "12.5", "0", "5" },
             new[] { "txtFirst", "txtSecond", "txtThird", "txtT", "txtH", "txtD", "txtX", "txtY", "txtZ" }.Select(b.Value).ToArray());
     }
 }
