@@ -23,6 +23,8 @@ function AddClickListener(handler) {
 // Tool details and tool search
 
 // CNC post processor
+// The cutting-data box that was typed in last (CNCPost sets it on every key stroke).
+var _elementToFocusId = null;
 
 // System requirements and program settings
 

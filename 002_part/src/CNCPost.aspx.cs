@@ -14,7 +14,6 @@ using myLornedorClassLibrary.modMain;
 using System.Collections.Generic;
 using System.Web.SessionState;
 using System.Web.Profile;
-using Utilities;
 using System.Globalization;
 using tools = myLornedorClassLibrary.Tools;
 
@@ -121,6 +120,8 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
         }
         clsUserDetails = (myLornedorClassLibrary.Tools.UserThreadDetails)Session["UserDetails"];
         pictureNo = "";
+        // Without the details Page_Load sends the user back (CheckRequiredSession).
+        if (clsUserDetails == null) return;
 
         #region set picture no
         // These families are holder-and-insert tools. Their picture is looked up on the holder row
@@ -195,7 +196,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
 
         Utilities.ApplyImageHover(this.btnNext);
 
-        (Master as CNCMaster).AddHistoryItem("", "newcatalog.aspx", null);
+        (Master as CNCMaster).AddHistoryItem("", "NewCatalog.aspx", null);
 
         // Reread from the session on every request. Postback handlers edit this object, and
         // btnNext_Click writes it back to the session.
