@@ -22,6 +22,20 @@ function AddClickListener(handler) {
 
 // Tool details and tool search
 
+// Puts the inserts table of the tool details (_insertsTableId, more than five rows) in a scrolling
+// box as high as the side image (_imgSimaId), so the page keeps its height.
+function FixInsertsTable() {
+    var table = document.getElementById(_insertsTableId);
+    if (!table)
+        return;
+    var img = document.getElementById(_imgSimaId);
+    var box = document.createElement("div");
+    box.style.overflowY = "auto";
+    box.style.height = ((img && img.offsetHeight > 0) ? img.offsetHeight : 150) + "px";
+    table.parentNode.insertBefore(box, table);
+    box.appendChild(table);
+}
+
 // CNC post processor
 
 // System requirements and program settings

@@ -158,7 +158,7 @@ public partial class ToolDetails : System.Web.UI.Page
             }
             else if (string.Equals(Request.QueryString["table"], "mti"))
             {
-                commandText = @"SELECT i.MillToolsInserts_ToolsFamily_id, i.MillToolsInserts_OrderingCode, p.ThreadProfile_Name, i.MillToolsInserts_mmORinch, i.MillToolsInserts_Pitch, i.MillToolsInserts_ThreadProfile_Id, i.MillToolsInserts_In_Ex, h.MillToolsHolder_L, CONVERT(float, 0) As Dummy_dth, f.ToolsFamily_Name ";
+                commandText = @"SELECT i.MillToolsInserts_ToolsFamily_id, i.MillToolsInserts_OrderingCode, p.ThreadProfile_Name, i.MillToolsInserts_mmORinch, i.MillToolsInserts_Pitch, i.MillToolsInserts_ThreadProfile_Id, i.MillToolsInserts_In_Ex, h.MillToolsHolder_L, 0.0 As Dummy_dth, f.ToolsFamily_Name ";
                 commandText += "FROM MillToolsInserts i, MillToolsHolder h, ThreadProfile p, ToolsFamily f ";
                 commandText += "WHERE i.MillToolsInserts_A=h.MillToolsHolder_A AND i.MillToolsInserts_ThreadProfile_Id=p.ThreadProfile_Id AND i.MillToolsInserts_ToolsFamily_id=f.ToolsFamily_Id ";
                 commandText += "AND i.MillToolsInserts_Id=" + nId.ToString();
