@@ -29,7 +29,7 @@
     <table id="tblDiameter" runat="server" visible="false">
         <tr>
             <td><asp:Label ID="lblDiameter" runat="server" settings_key="toolRco_Diameter"></asp:Label></td>
-            <td><asp:TextBox ID="txtDiameter" runat="server" Width="80px" /></td>
+            <td><asp:TextBox ID="txtDiameter" runat="server" Width="80px" /><asp:CompareValidator ID="valDiameter" runat="server" ControlToValidate="txtDiameter" Operator="DataTypeCheck" Type="Double" Display="Dynamic" ErrorMessage="*" /></td>
             <td>
                 <asp:RadioButtonList ID="rdbDlst" runat="server" AutoPostBack="true" RepeatDirection="Horizontal" OnSelectedIndexChanged="rdbDlst_SelectedIndexChanged">
                     <asp:ListItem Value="mm" Text="mm" Selected="True" />
@@ -42,7 +42,7 @@
     <table id="tblLength" runat="server" visible="false">
         <tr>
             <td><asp:Label ID="lblLength" runat="server" settings_key="toolRco_Length"></asp:Label></td>
-            <td><asp:TextBox ID="txtLength" runat="server" Width="80px" /></td>
+            <td><asp:TextBox ID="txtLength" runat="server" Width="80px" /><asp:CompareValidator ID="valLength" runat="server" ControlToValidate="txtLength" Operator="DataTypeCheck" Type="Double" Display="Dynamic" ErrorMessage="*" /></td>
             <td>
                 <asp:RadioButtonList ID="rdbLenlst" runat="server" AutoPostBack="true" RepeatDirection="Horizontal" OnSelectedIndexChanged="rdbLenlst_SelectedIndexChanged">
                     <asp:ListItem Value="mm" Text="mm" Selected="True" />

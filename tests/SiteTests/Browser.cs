@@ -74,11 +74,13 @@ public class Browser
             if ((type == "checkbox" || type == "radio") && !tag.Contains("checked")) continue;
             fields[name] = Attr(tag, "value") ?? (type == "checkbox" ? "on" : "");
         }
-        foreach (Match select in Regex.Matches(Html, "<select[^>]*name=\"([^\"]*)\"[^>]*>(.*?)</select>", RegexOptions.Singleline))
+        foreach (Match select in Regex.Matches(Html, "<select([^>]*)name=\"([^\"]*)\"([^>]*)>(.*?)</select>", RegexOptions.Singleline))
         {
-            var options = Regex.Matches(select.Groups[2].Value, "<option[^>]*>").Cast<Match>().Select(m => m.Value).ToList();
-            string chosen = options.FirstOrDefault(o => o.Contains("selected")) ?? options.FirstOrDefault();
-            if (chosen != null) fields[select.Groups[1].Value] = Attr(chosen, "value");
+            var options = Regex.Matches(select.Groups[4].Value, "<option[^>]*>").Cast<Match>().Select(m => m.Value).ToList();
+            // A list box (size > 1) posts nothing while no item is chosen; a drop-down its first item.
+            bool listBox = Regex.IsMatch(select.Groups[1].Value + select.Groups[3].Value, "size=\"([2-9]|\\d\\d)");
+            string chosen = options.FirstOrDefault(o => o.Contains("selected")) ?? (listBox ? null : options.FirstOrDefault());
+            if (chosen != null) fields[select.Groups[2].Value] = Attr(chosen, "value");
         }
         foreach (Match area in Regex.Matches(Html, "<textarea[^>]*name=\"([^\"]*)\"[^>]*>(.*?)</textarea>", RegexOptions.Singleline))
             fields[area.Groups[1].Value] = HttpUtility.HtmlDecode(area.Groups[2].Value.TrimStart('\r', '\n', '\t'));
