@@ -1107,6 +1107,8 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
         rbtMm.Checked = true;                       //set the display to be in mm
         rdbMmInch.SelectedIndex = 0;
         whichRbtisPress = "mm";
+        lblmMin.Visible = lblmmMin.Visible = lblmmTooth.Visible = true;
+        lblftMin.Visible = lblinchMin.Visible = lblinchTooth.Visible = false;
 
         if (cmbMaterialG.SelectedItem.Value != "-1")
         {

@@ -119,6 +119,11 @@ public class CncPostTests
         Shown(Math.Round(fzInch * 25.4, 3), b, "txtCD_Fz");
         Shown(Math.Round(vfInch * 25.4, 0), b, "txtCD_Vf");
         Assert.Equal("m/min", b.Text("lblmMin"));
+
+        // Another material while in inch: the data come back in mm, and so do the units.
+        b.Change("rdbMmInch", "inch").Change("cmbMaterialG", "5");
+        Assert.Equal("mm", b.Value("rdbMmInch"));
+        Assert.Equal("m/min", b.Text("lblmMin"));
     }
 
     [Fact]
