@@ -23,7 +23,7 @@
     <br />
     <asp:ImageButton ID="btnDecline" runat="server" ImageUrl="Graphics_Data/btns/eng/decline_R.gif" AlternateText="Decline" Visible="false" OnClick="btnDecline_Click" />
     <asp:ImageButton ID="btnContinue" runat="server" ImageUrl="Graphics_Data/btns/eng/continue_R.gif" AlternateText="Continue" Visible="false" OnClick="btnContinue_Click" />
-    <div id="offlineVersion" runat="server">Offline version</div>
+    <div id="offlineVersion" runat="server"></div>
     <br />
     <asp:Label ID="lblCreator" runat="server"></asp:Label>
 </div>
