@@ -34,7 +34,7 @@ public static class Utilities
         if (lang.Items[key] == null)
         {
             if (english == null)
-                english = new Settings(HttpRuntime.AppDomainAppPath + "Settings/" + Languages.ENGLISH.ToString() + ".xml");
+                english = new Settings(SettingsFile(Languages.ENGLISH));
             return Convert.ToString(english.Items[key]);
         }
         return Convert.ToString(lang.Items[key]);
@@ -48,8 +48,13 @@ public static class Utilities
     /// </summary>
     public static void ApplyChosenLanguage(Languages language)
     {
-        HttpContext.Current.Session["lang"] = new Settings(HttpRuntime.AppDomainAppPath + "Settings/" + language.ToString() + ".xml");
+        HttpContext.Current.Session["lang"] = new Settings(SettingsFile(language));
         HttpContext.Current.Session["Language"] = language;
+    }
+
+    private static string SettingsFile(Languages language)
+    {
+        return HttpRuntime.AppDomainAppPath + "Settings/" + language.ToString() + ".xml";
     }
 
     /// <summary>
@@ -107,9 +112,7 @@ public static class Utilities
     /// </summary>
     public static void Show(string message)
     {
-        Page page = (Page)HttpContext.Current.Handler;
-        ScriptManager.RegisterStartupScript(page, typeof(Utilities), "alert" + message.GetHashCode(),
-            "alert(" + HttpUtility.JavaScriptStringEncode(message, true) + ");", true);
+        AddOnloadScript((Page)HttpContext.Current.Handler, "alert(" + HttpUtility.JavaScriptStringEncode(message, true) + ");");
     }
 }
 

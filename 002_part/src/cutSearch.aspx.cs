@@ -22,17 +22,13 @@ public partial class cutSearch : System.Web.UI.Page
 
         if (!IsPostBack)
         {
-            using (OleDbConnection con = myLornedorClassLibrary.Data.ConnectTODB.OpenConn())
+            // Closing the reader also closes the shared connection.
+            using (OleDbDataReader familiesReader = myLornedorClassLibrary.Data.dataRead.getdataReader("SELECT ToolsFamily_Id, ToolsFamily_Name FROM ToolsFamily ORDER BY ViewOrder"))
             {
-                OleDbCommand cmd = new OleDbCommand("SELECT ToolsFamily_Id, ToolsFamily_Name FROM ToolsFamily ORDER BY ViewOrder", con);
-                using (OleDbDataReader familiesReader = cmd.ExecuteReader())
-                {
-                    cmbFamilies.DataSource = familiesReader;
-                    cmbFamilies.DataValueField = "ToolsFamily_Id";
-                    cmbFamilies.DataTextField = "ToolsFamily_Name";
-                    cmbFamilies.DataBind();
-                }
-                con.Close();
+                cmbFamilies.DataSource = familiesReader;
+                cmbFamilies.DataValueField = "ToolsFamily_Id";
+                cmbFamilies.DataTextField = "ToolsFamily_Name";
+                cmbFamilies.DataBind();
             }
             cmbFamilies.Items.Insert(0, new ListItem(Utilities.GetLanguageText("ToolSearchChoose"), string.Empty));
         }
@@ -68,25 +64,18 @@ public partial class cutSearch : System.Web.UI.Page
     /// </summary>
     private int FillGrid(GridView grid, string sql, int familyId)
     {
-        grid.DataSource = null;
+        OleDbDataReader reader = null;
         if (sql != null)
         {
-            using (OleDbConnection con = myLornedorClassLibrary.Data.ConnectTODB.OpenConn())
-            {
-                OleDbCommand cmd = new OleDbCommand(sql, con);
-                cmd.Parameters.AddWithValue("?", familyId);
-                using (OleDbDataReader reader = cmd.ExecuteReader())
-                {
-                    grid.DataSource = reader;
-                    grid.DataBind();
-                }
-                con.Close();
-            }
+            OleDbCommand cmd = new OleDbCommand(sql, myLornedorClassLibrary.Data.ConnectTODB.OpenConn());
+            cmd.Parameters.AddWithValue("?", familyId);
+            // Closing the reader also closes the shared connection.
+            reader = cmd.ExecuteReader(CommandBehavior.CloseConnection);
         }
-        else
-        {
-            grid.DataBind();
-        }
+        grid.DataSource = reader;
+        grid.DataBind();
+        if (reader != null)
+            reader.Close();
         grid.Visible = grid.Rows.Count > 0;
         return grid.Rows.Count;
     }

@@ -63,7 +63,7 @@ Namespace Tools
         ''' A size of this tool in mm: inch tools are multiplied by 25.4.
         ''' </summary>
         Private Function ToMM(ByVal value As Double) As Double
-            Return If(_strTools_mmORinch = "inch", value * 25.4, value)
+            Return If(_strTools_mmORinch = "inch", modMain.mainFun.CMm(value), value)
         End Function
 #End Region
 #Region "Prop"

@@ -54,7 +54,7 @@ Namespace Tools
         ''' A size of this holder in mm: inch holders are multiplied by 25.4.
         ''' </summary>
         Private Function ToMM(ByVal value As Double) As Double
-            Return If(_strMillToolsHolder_mmORinch = "inch", value * 25.4, value)
+            Return If(_strMillToolsHolder_mmORinch = "inch", modMain.mainFun.CMm(value), value)
         End Function
 #End Region
 #Region "Prop"
