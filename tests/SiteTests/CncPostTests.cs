@@ -67,14 +67,7 @@ public class CncPostTests
     /// <summary>The catalogue's first tool of the family for the thread, then CNC - Post Processor.</summary>
     Browser Open(string family)
     {
-        var b = site.NewBrowser().Get("MainMenu.aspx").ClickImage("btnToolRecommendation");
-        b.Change("cmbThread", "1");
-        b.Change("cmbTPI", Pitch.ToString(Inv));
-        b.Change("cmbInEx", "IN");
-        b.ClickImage("btnCatalog", "txtDiameter", ThreadOD.ToString(Inv), "txtLength", Length.ToString(Inv));
-        b.ClickImage("btnMM");
-        b.Change("cmbToolFamilies", family);
-        b.Post("__EVENTTARGET", "ctl00$MainContent$dgToolsMm", "__EVENTARGUMENT", "Select$0");
+        var b = site.CatalogueTool(ThreadOD.ToString(Inv), Length.ToString(Inv), family);
         return b.ClickImage("btnPostProcessor");
     }
 

@@ -33,10 +33,7 @@ public class DetailsTests
     // Recommendation of an ISO 1.5 internal thread (mm), the family and the first row, then details.
     Browser FromCatalogue(string diameter, string length, string family)
     {
-        var b = site.NewBrowser().Get("MainMenu.aspx").ClickImage("btnToolRecommendation");
-        b.Change("cmbThread", "1").Change("cmbTPI", "1.5").Change("cmbInEx", "IN");
-        b.ClickImage("btnCatalog", "txtDiameter", diameter, "txtLength", length).ClickImage("btnMM");
-        b.Change("cmbToolFamilies", family).Post("__EVENTTARGET", "ctl00$MainContent$dgToolsMm", "__EVENTARGUMENT", "Select$0");
+        var b = site.CatalogueTool(diameter, length, family);
         Assert.EndsWith("/ToolDetails.aspx", b.ClickImage("btnToolDetails").Redirect);
         return b;
     }

@@ -24,14 +24,7 @@ public class SettingsTests
     /// </summary>
     Browser ToSysRequirement(string family, string material)
     {
-        var b = site.NewBrowser().Get("MainMenu.aspx").ClickImage("btnToolRecommendation");
-        b.Change("cmbThread", "1");
-        b.Change("cmbTPI", "1.5");
-        b.Change("cmbInEx", "IN");
-        b.ClickImage("btnCatalog", "txtDiameter", "12", "txtLength", "15");
-        b.ClickImage("btnMM");
-        if (family != "1") b.Change("cmbToolFamilies", family);
-        b.Post("__EVENTTARGET", "ctl00$MainContent$dgToolsMm", "__EVENTARGUMENT", "Select$0");
+        var b = site.CatalogueTool("12", "15", family);
         b.ClickImage("btnPostProcessor");
         b.Change("cmbMaterialG", material);
         cycleTime = double.Parse(Regex.Match(b.Html, "id=\"spnCycleTime\">([^<]*)<").Groups[1].Value, Inv);

@@ -59,6 +59,19 @@ public sealed class SiteFixture : IDisposable
 
     public Browser NewBrowser() { return new Browser(BaseUrl); }
 
+    /// <summary>
+    /// From the main menu: the recommendation of an ISO 1.5 internal thread of the diameter and
+    /// length, then the mm catalogue with the family chosen and its first tool selected.
+    /// </summary>
+    public Browser CatalogueTool(string diameter, string length, string family)
+    {
+        var b = NewBrowser().Get("MainMenu.aspx").ClickImage("btnToolRecommendation");
+        b.Change("cmbThread", "1").Change("cmbTPI", "1.5").Change("cmbInEx", "IN");
+        b.ClickImage("btnCatalog", "txtDiameter", diameter, "txtLength", length).ClickImage("btnMM");
+        b.Change("cmbToolFamilies", family);
+        return b.Post("__EVENTTARGET", "ctl00$MainContent$dgToolsMm", "__EVENTARGUMENT", "Select$0");
+    }
+
     public void Dispose() { Script("stop"); }
 }
 
