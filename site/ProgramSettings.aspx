@@ -75,5 +75,5 @@
         <asp:RangeValidator ID="rvZ" runat="server" ControlToValidate="txtZ" Type="Double" MinimumValue="-9999" MaximumValue="9999" Text="*" /></td>
 </tr>
 </table>
-<asp:ImageButton ID="btnNext" runat="server" ImageUrl="Graphics_Data/btns/eng/next_R.gif" AlternateText="Next" OnClick="btnNext_Click" />
+<asp:ImageButton ID="btnNext" runat="server" ImageUrl="Graphics_Data/btns/eng/next_R.gif" AlternateText="Next" OnClientClick="if (!Page_ClientValidate()) return false;" OnClick="btnNext_Click" />
 </asp:Content>

@@ -53,11 +53,11 @@
     </table>
     <table id="tblCatalogButton" runat="server">
         <tr>
-            <td colspan="2"><asp:ImageButton ID="btnCatalog" runat="server" ImageUrl="Graphics_Data/btns/eng/catalog_R.gif" AlternateText="Catalog" OnClick="btnCatalog_Click" /></td>
+            <td colspan="2"><asp:ImageButton ID="btnCatalog" runat="server" ImageUrl="Graphics_Data/btns/eng/catalog_R.gif" AlternateText="Catalog" OnClientClick="if (!Page_ClientValidate()) return false;" OnClick="btnCatalog_Click" /></td>
         </tr>
         <tr id="trMMorInch" runat="server" visible="false">
-            <td><asp:ImageButton ID="btnMM" runat="server" ImageUrl="Graphics_Data/btns/eng/mm_R.gif" AlternateText="mm catalog" OnClick="btnMM_Click" /></td>
-            <td><asp:ImageButton ID="btnInch" runat="server" ImageUrl="Graphics_Data/btns/eng/inch_R.gif" AlternateText="inch catalog" OnClick="btnInch_Click" /></td>
+            <td><asp:ImageButton ID="btnMM" runat="server" ImageUrl="Graphics_Data/btns/eng/mm_R.gif" AlternateText="mm catalog" OnClientClick="if (!Page_ClientValidate()) return false;" OnClick="btnMM_Click" /></td>
+            <td><asp:ImageButton ID="btnInch" runat="server" ImageUrl="Graphics_Data/btns/eng/inch_R.gif" AlternateText="inch catalog" OnClientClick="if (!Page_ClientValidate()) return false;" OnClick="btnInch_Click" /></td>
         </tr>
     </table>
     <div id="lblUserMessage" runat="server" visible="false" style="color: red;"></div>

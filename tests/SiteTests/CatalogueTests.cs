@@ -80,6 +80,16 @@ public class CatalogueTests
     }
 
     [Fact]
+    public void CatalogueButtonsRunTheNumberValidatorsBeforeTheySubmit()
+    {
+        // Mono's image buttons submit past a failed validation unless their own click stops it.
+        var b = Recommendation().Change("cmbThread", "1").Change("cmbTPI", "1.5").Change("cmbInEx", "IN");
+        b.ClickImage("btnCatalog", "txtDiameter", "12", "txtLength", "15");
+        foreach (string button in new[] { "btnCatalog", "btnMM", "btnInch" })
+            Assert.Contains("onclick=\"if (!Page_ClientValidate()) return false;", Regex.Match(b.Html, "<input[^>]*" + button + "\"[^>]*>").Value);
+    }
+
+    [Fact]
     public void SizeBasedStandardFillsDiameterAndLengthFromThreadDetails()
     {
         // BSP 1/2: its only TPI (14) is chosen; Diameter 20.955, Length 13.2.

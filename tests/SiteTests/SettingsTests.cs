@@ -111,6 +111,7 @@ public class SettingsTests
         Assert.False(Hidden(b, "txtThird"));
         Assert.Equal(cycleTime * 3, double.Parse(b.Value("txtCycleTime"), Inv), 6);
 
+        Assert.Contains("onclick=\"if (!Page_ClientValidate()) return false;", Regex.Match(b.Html, "<input[^>]*btnNext\"[^>]*>").Value);
         b.ClickImage("btnNext", "txtFirst", "60", "txtT", "7", "txtH", "2", "txtX", "12.5", "txtZ", "5");
         Assert.EndsWith("/CNC.aspx", b.Redirect);
 
