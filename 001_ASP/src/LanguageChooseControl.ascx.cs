@@ -174,9 +174,13 @@ public partial class LanguageChoose : System.Web.UI.UserControl
             m_sPath = Server.MapPath("Readmes/eula_en_offline.txt");
         }
 
-        // Only English and Russian get their own index; every other language shares index 2.
-        positionOfEULA = sender == btnEng ? 0 :
-                         sender == btnRus ? 1 : 2;
+        // Each language with its own terms text gets its own index, in the order of downloadEULA;
+        // Spanish, which has none there, gets the English terms.
+        positionOfEULA = sender == btnRus ? 1 :
+                         sender == btnPor ? 2 :
+                         sender == btnGer ? 3 :
+                         sender == btnIta ? 4 :
+                         sender == btnTur ? 5 : 0;
 
         showEULA(positionOfEULA);
 
@@ -192,8 +196,8 @@ public partial class LanguageChoose : System.Web.UI.UserControl
 
     private void showEULA(int index)
     {
-        // Maps the button index to the same numbers used in the option cookie: 0 becomes 1, 1
-        // becomes 2, 2 becomes 3, and anything above 4 becomes 14.
+        // Maps the button index to the language's position: 0 becomes 1, 1 becomes 2, 2 becomes 3,
+        // 3 becomes 4, 4 becomes 10 and anything above 4 becomes 14.
         int       positionOfEULA = (index == 0) ? 1 :
                                    (index == 1) ? 2 :
                                    (index == 2) ? 3 :
@@ -202,18 +206,20 @@ public partial class LanguageChoose : System.Web.UI.UserControl
                                    14;
 
         string    Languages = DirectoryList(Server.MapPath("Readmes/"));
+        string    englishPath = m_sPath;
 
         // Takes two characters at offset (positionOfEULA - 1) * 3: position 1 reads from 0,
         // position 3 reads from 6. The string must reach offset + 2, or Substring throws.
         string    i         = Languages.Substring((positionOfEULA - 1) * 3, 2);
 
         // Cuts the path down to a prefix ending in "_" so a language code can be appended, for
-        // example "eula_en.txt" becomes "eula_" and then "eula_" + code + ".txt".
+        // example "eula_en.txt" or "eula_en_offline.txt" becomes "eula_" and then
+        // "eula_" + code + ".txt".
         if (m_sPath.Contains("eula_en"))
         {
             if (m_sPath.Contains(".txt"))
             {
-                m_sPath = m_sPath.Replace("_en.txt", "_");
+                m_sPath = m_sPath.Substring(0, m_sPath.LastIndexOf("eula_en") + "eula_".Length);
             }
             else
             {
@@ -229,12 +235,12 @@ public partial class LanguageChoose : System.Web.UI.UserControl
             m_sPath = m_sPath.Replace(".txt", "_");
         }
 
+        // Without a terms file in the chosen language, the English one is shown.
         if (!File.Exists(m_sPath + i + ".txt"))
-            m_sPath = m_sPath + i + ".txt";
+            m_sPath = englishPath;
         else
             m_sPath = m_sPath + i + ".txt"; 
         
-        // Throws if the built file name does not exist, since nothing above handles that case.
         txtEULA.Text = File.ReadAllText(m_sPath);
 
         return;
@@ -244,22 +250,24 @@ public partial class LanguageChoose : System.Web.UI.UserControl
     {
         string[] Directorys;
         string   Directory;
-        string   Language;
+        string   Language = "";
 
         // For Directorys array. 
         Directorys = System.IO.Directory.GetDirectories(sDir);
 
-        // The loop returns on its first pass, so only one folder is ever read.
+        // Every subfolder adds one three-character entry to the list.
         foreach (string dir in Directorys)
         {
 
             Directory = Path.GetFileName(dir);
 
-            // Takes the first three characters of the first subfolder's name; a name shorter than
+            // Takes the first three characters of the subfolder's name; a name shorter than
             // three characters makes Substring throw.
-            Language  = Directory.Substring(0, 3);
-            return Language;
+            Language += Directory.Substring(0, 3);
         }
+
+        if (Language.Length > 0)
+            return Language;
 
         // Default EULA in English. 
         return "101";
