@@ -17,8 +17,8 @@ public partial class NewCatalog : Page
     /// <summary>
     /// These constants are positions in cmbToolFamilies, and cmbToolFamilies_TestIndexExistsData
     /// compares them with SelectedIndex. Its check is therefore only right while the ViewOrder sort
-    /// puts the families in this exact order. The button handlers and FillChamfer also compare them
-    /// with FamilyId, which comes from ToolsFamily_Id.
+    /// puts the families in this exact order. FamilyId holds ToolsFamily_Id, so the button handlers
+    /// and FillChamfer compare it with the family ids (16 DMT, 14 MTH), not with these positions.
     /// </summary>
     private const int MT = 0;
     private const int MTB = 1;
@@ -211,7 +211,7 @@ public partial class NewCatalog : Page
             while (descrReader.Read())
             {
                 String id = descrReader["ToolsFamily_Id"].ToString();
-                String descr = (String)descrReader["ToolsFamily_Description"];
+                String descr = descrReader["ToolsFamily_Description"] as String;
                 if (!String.IsNullOrEmpty(id) && !String.IsNullOrEmpty(descr) && !descrs.ContainsKey(id))
                     descrs.Add(id, descr);
             }
@@ -360,7 +360,7 @@ public partial class NewCatalog : Page
             familiesReader = cmd.ExecuteReader();
             if (familiesReader.Read()) {
                 // Uppercased so the switch below matches regardless of the stored case.
-                selectedFamilyDescriptionStr = ((string)familiesReader["ToolsFamily_Description"]).ToUpper();
+                selectedFamilyDescriptionStr = (familiesReader["ToolsFamily_Description"] as string)?.ToUpper();
             }
             familiesReader.Close();
             familiesReader.Dispose();
@@ -594,7 +594,7 @@ public partial class NewCatalog : Page
                 dt = ds.Tables[0];
             }
 
-            if (ds.Tables[0].Rows.Count <= 0)
+            if (dt == null || dt.Rows.Count <= 0)
                 return false;
             else
                 return true;
@@ -603,16 +603,16 @@ public partial class NewCatalog : Page
     }
 
     protected void btnPostProcessor_Click(object sender, System.EventArgs e) {
-        // Both handlers compare FamilyId with the position constants; tool details fill the
-        // chamfer only for MMT.
-        if (clsUserDetails.FamilyId == MMT || clsUserDetails.FamilyId == MTH) FillChamfer();
+        // DMT (16) and MTH (14) are the families SysRequirement offers a chamfer for; both
+        // handlers fill it for them.
+        if (clsUserDetails.FamilyId == 16 || clsUserDetails.FamilyId == 14) FillChamfer();
         Session["UserDetails"] = clsUserDetails;
         Response.Redirect("CNCPost.aspx");
     }
 
     protected void btnToolDetails_Click(object sender, System.EventArgs e) {
 
-        if (clsUserDetails.FamilyId == MMT) FillChamfer();
+        if (clsUserDetails.FamilyId == 16 || clsUserDetails.FamilyId == 14) FillChamfer();
         (Master as CNCMaster).AddHistoryItem("Back to NewCatalog", "NewCatalog.aspx");
         Session["UserDetails"] = clsUserDetails;
         Session["SelectedToolFamily"] = cmbToolFamilies.SelectedItem.Text;
@@ -738,7 +738,7 @@ public partial class NewCatalog : Page
         {
             if (familiesReader.Read())
             {
-                if (clsUserDetails.FamilyId == MTH)
+                if (clsUserDetails.FamilyId == 14)
                 {
                     // MTH chamfer width is half the difference between Tools_Int_Min and Tools_DD,
                     // e.g. (10 - 6) / 2 = 2. Other families take Tools_Int_Min directly.

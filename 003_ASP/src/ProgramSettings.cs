@@ -158,24 +158,26 @@ public class ProgramSettings : System.Web.UI.Page, System.Web.SessionState.IRequ
                 if (UserThreadDetail.ThreadProfileId != 1 && UserThreadDetail.ThreadProfileId != 10)
                     tpi = 25.4 / tpi;
                 string Strsql = "";
-                OleDbConnection Conn_To_DB = ConnectTODB.OpenConn();
-                // The pitch picks one Materials column: below 1.75, 1.75 up to 2.5, or 2.5 and
-                // above. For example, 1.5875 reads P_1_75.
-                if ((tpi >= 1.75) && (tpi < 2.5))
-                    Strsql += "SELECT P_1_75_To_2_5 ";
-                else if (tpi < 1.75)
-                    Strsql += "SELECT P_1_75 ";
-                else if (tpi >= 2.5)
-                    Strsql += "SELECT P_2_5 ";
+                using (OleDbConnection Conn_To_DB = ConnectTODB.OpenConn())
+                {
+                    // The pitch picks one Materials column: below 1.75, 1.75 up to 2.5, or 2.5 and
+                    // above. For example, 1.5875 reads P_1_75.
+                    if ((tpi >= 1.75) && (tpi < 2.5))
+                        Strsql += "SELECT P_1_75_To_2_5 ";
+                    else if (tpi < 1.75)
+                        Strsql += "SELECT P_1_75 ";
+                    else if (tpi >= 2.5)
+                        Strsql += "SELECT P_2_5 ";
 
-                Strsql += " FROM Materials";
-                Strsql +=  " WHERE Material_Id=?";
-                OleDbCommand comm = new OleDbCommand(Strsql, Conn_To_DB);
-                comm.Parameters.AddWithValue("@Material_Id", UserThreadDetail.materialNo);
-                // The stored value must be one of the dropdown values; an unmatched value or a
-                // null result throws here.
-                ddlRadialPass.SelectedValue = comm.ExecuteScalar().ToString();
-                Conn_To_DB.Close();
+                    Strsql += " FROM Materials";
+                    Strsql +=  " WHERE Material_Id=?";
+                    OleDbCommand comm = new OleDbCommand(Strsql, Conn_To_DB);
+                    comm.Parameters.AddWithValue("@Material_Id", UserThreadDetail.materialNo);
+                    // The stored value must be one of the dropdown values; an unmatched value or a
+                    // null result throws here, and the connection is closed either way.
+                    ddlRadialPass.SelectedValue = comm.ExecuteScalar().ToString();
+                    Conn_To_DB.Close();
+                }
 
                 //add minus one (to the value)to combined
 

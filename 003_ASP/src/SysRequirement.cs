@@ -140,19 +140,18 @@ public class SysRequirement : System.Web.UI.Page
         {
             #region fill cncControls dropdown list
             #region Process & fill cnc controls
-            // A failure to read the controls leaves the list empty and is ignored, so the handlers
-            // called below then run with no selected control.
+            // A failure to read the controls stops the page with its own error, before the
+            // handlers below would run on an empty list; the connection is closed either way.
+            string strConn = System.Web.Configuration.WebConfigurationManager.ConnectionStrings["TalrodexDB"].ConnectionString;
+
+            // check whether we are using the stand alone app
+            if (System.Configuration.ConfigurationManager.AppSettings["Standalone"] == "true")
+                strConn = Utilities.GetSAConn();
+
+
+            OleDbConnection conn = new OleDbConnection(strConn);
             try
             {
-                string strConn = System.Web.Configuration.WebConfigurationManager.ConnectionStrings["TalrodexDB"].ConnectionString;
-
-                // check whether we are using the stand alone app
-                if (System.Configuration.ConfigurationManager.AppSettings["Standalone"] == "true")
-                    strConn = Utilities.GetSAConn();
-
-
-                OleDbConnection conn = new OleDbConnection(strConn);
-
                 conn.Open();
                 string strSQL = "SELECT ID, Control_Name, Control_Type FROM Controls Order By ID";
                 OleDbCommand cmd = new OleDbCommand(strSQL, conn);
@@ -161,10 +160,11 @@ public class SysRequirement : System.Web.UI.Page
                 cmbCncControl.DataValueField = "ID";
                 cmbCncControl.DataTextField = "Control_Name";
                 cmbCncControl.DataBind();
-
+            }
+            finally
+            {
                 conn.Close();
             }
-            catch { }
 
             // These are called by hand because selection events do not fire on the first load.
             // They fill the program number and set a cutting direction for the default hand before
@@ -447,13 +447,15 @@ public class SysRequirement : System.Web.UI.Page
         if (!CheckBoxCham.Checked || IsCheckChamferOK() && CheckBoxCham.Checked)
         {
             //get the CNC control type from table in db
-            OleDbConnection conn = ConnectTODB.OpenConn();
-            OleDbCommand cmdGetControlText = new OleDbCommand("SELECT Control_Type FROM Controls WHERE ID=?", conn);
-            cmdGetControlText.Parameters.AddWithValue("?", Convert.ToInt32(cmbCncControl.SelectedValue));
-            // ExecuteScalar returns null when no row has the ID, and ToString on it then throws,
-            // so the selected value must exist in Controls.
-            UserThreadDetail.CncControlType = cmdGetControlText.ExecuteScalar().ToString();// also the control type that associte in relation to the control name
-            conn.Close();
+            using (OleDbConnection conn = ConnectTODB.OpenConn())
+            {
+                OleDbCommand cmdGetControlText = new OleDbCommand("SELECT Control_Type FROM Controls WHERE ID=?", conn);
+                cmdGetControlText.Parameters.AddWithValue("?", Convert.ToInt32(cmbCncControl.SelectedValue));
+                // ExecuteScalar returns null when no row has the ID, and ToString on it then throws,
+                // so the selected value must exist in Controls; the connection is closed either way.
+                UserThreadDetail.CncControlType = cmdGetControlText.ExecuteScalar().ToString();// also the control type that associte in relation to the control name
+                conn.Close();
+            }
 
             //****************
             //HEAD
@@ -543,13 +545,13 @@ public class SysRequirement : System.Web.UI.Page
     protected void Page_PreRender(object sender, EventArgs e)
     {
         // Re-read from the session because PreRender also runs after Page_Load returned early on a
-        // missing session object. Here a null object would throw on FamilyId before the null check
-        // further down is reached.
+        // missing session object; the family and chamfer lines then are skipped like the picture.
         UserThreadDetail = (UserThreadDetails)Session["UserDetails"];
 
         #region Display pic
-        ClientScript.RegisterClientScriptBlock(this.GetType(), "1", "var famID = " + UserThreadDetail.FamilyId + ";", true);//was added for javascript function checkI_EX.
-        if (UserThreadDetail.FamilyId == 16 || UserThreadDetail.FamilyId == 14)//chamfer Existres
+        if (UserThreadDetail != null)
+            ClientScript.RegisterClientScriptBlock(this.GetType(), "1", "var famID = " + UserThreadDetail.FamilyId + ";", true);//was added for javascript function checkI_EX.
+        if (UserThreadDetail != null && (UserThreadDetail.FamilyId == 16 || UserThreadDetail.FamilyId == 14))//chamfer Existres
         {
             lblChamf.Text = Utilities.GetLanguageText("Chamfer_lbl");
             if (IsPostBack)

@@ -122,18 +122,19 @@ public partial class ToolRecommed : System.Web.UI.Page
 
         this.Page.ClientScript.RegisterClientScriptInclude("main", "Talrodex.js");
 
-        // On postback the text boxes hold what the user typed. Parsing them back stores them in
-        // session again, so PreRender shows the same values. double.Parse uses the current culture
-        // here.
+        // On postback the text boxes hold what the user typed. A number is stored in session
+        // again, so PreRender shows the same value; text that is not a number is left to the
+        // validators. double.TryParse uses the current culture here.
+        double typedValue;
         if (this.Page.IsPostBack)
         {
-            if (!String.IsNullOrEmpty(txtLength.Text))
+            if (double.TryParse(txtLength.Text, out typedValue))
             {
-                SetLengthValue(double.Parse(txtLength.Text));
+                SetLengthValue(typedValue);
             }
-            if (!String.IsNullOrEmpty(txtDiameter.Text))
+            if (double.TryParse(txtDiameter.Text, out typedValue))
             {
-                SetDiameterValue(double.Parse(txtDiameter.Text));
+                SetDiameterValue(typedValue);
             }
         }
       
@@ -178,10 +179,12 @@ public partial class ToolRecommed : System.Web.UI.Page
             {
                 cmd.CommandType = CommandType.Text;
                 cmbThread.ClearSelection();
-                cmbThread.DataSource = cmd.ExecuteReader();
+                OleDbDataReader threadsReader = cmd.ExecuteReader();
+                cmbThread.DataSource = threadsReader;
                 cmbThread.DataValueField = "ThreadProfile_id";
                 cmbThread.DataTextField = "ThreadProfile_Name";
                 cmbThread.DataBind();
+                threadsReader.Close();
                 cmbThread.Items.Insert(0, new ListItem("", "-1"));
             }
             // The row count of the tool families goes into toosFamilyNum.
@@ -299,10 +302,12 @@ public partial class ToolRecommed : System.Web.UI.Page
         cmd = new OleDbCommand(strSQL, objConn);
         cmd.CommandType = CommandType.Text;
         objCmb.ClearSelection();
-        objCmb.DataSource = cmd.ExecuteReader();
+        OleDbDataReader comboReader = cmd.ExecuteReader();
+        objCmb.DataSource = comboReader;
         objCmb.DataValueField = strDataValueField;
         objCmb.DataTextField = strDataTextField;
         objCmb.DataBind();
+        comboReader.Close();
         objCmb.Items.Insert(0, new ListItem("", ""));
         cmd.Dispose();
     }
@@ -376,12 +381,13 @@ public partial class ToolRecommed : System.Web.UI.Page
      {
          if (Session["Dval"] != null)
          {
-             Dval = (double)Session["Dval"];
+             Dval = Convert.ToDouble(Session["Dval"]);
          }
 
-         if (txtDiameter.Text != "" && txtDiameter.Text != "0")
+         // Text that is not a number is left to the validator, and nothing is converted.
+         if (txtDiameter.Text != "" && !double.TryParse(txtDiameter.Text, out Dval))
          {
-             Dval = Convert.ToDouble(txtDiameter.Text);
+             return;
          }
 
          // inch diamter selected
@@ -427,12 +433,12 @@ public partial class ToolRecommed : System.Web.UI.Page
      {
          if (Session["Lval"] != null)
          {
-             Lval = (double)Session["Lval"];
+             Lval = Convert.ToDouble(Session["Lval"]);
          }
 
-         if (txtLength.Text != "" && txtLength.Text != "0")
+         if (txtLength.Text != "" && !double.TryParse(txtLength.Text, out Lval))
          {
-             Dval = Convert.ToDouble(txtLength.Text);
+             return;
          }
 
          if (rdbLenlst.SelectedItem.Value == "inch")
@@ -573,13 +579,17 @@ public partial class ToolRecommed : System.Web.UI.Page
                     
                    break;
             }
-            if (this.cmbTPI.Items.Count == 1)
+            // A list filled here with one real value (Count 2 with the blank item) has it chosen,
+            // and the chain moves on as if the user had picked it.
+            if (this.trThreadFormTPI.Visible && this.cmbTPI.Items.Count == 2)
             {
                 this.cmbTPI.SelectedIndex = 1;
+                this.cmbTPI_SelectedIndexChanged(sender, e);
             }
-            if (this.cmbSize.Items.Count == 1)
+            if (this.trThreadFormSize.Visible && this.cmbSize.Items.Count == 2)
             {
                 this.cmbSize.SelectedIndex = 1;
+                this.cmbSize_SelectedIndexChanged(sender, e);
             }
             // The label text is kept in session under TpiPichSize.
             Session["TpiPichSize"] = this.lblTPI.Text;

@@ -101,6 +101,30 @@ public class CatalogueTests
     }
 
     [Fact]
+    public void SingleSizeOrPitchOfAStandardIsChosenAndTheChainMovesOn()
+    {
+        // MJ: the tools' only pitch (1); NPSF: its only size (1/8) and that size's TPI (27).
+        var b = Recommendation().Change("cmbThread", "10");
+        Assert.Equal("1", b.Value("cmbTPI"));
+        Assert.Contains("cmbInEx", b.Html);
+        b.Change("cmbThread", "9");
+        Assert.Equal(new[] { "0.125", "27" }, new[] { b.Value("cmbSize"), b.Value("cmbTPI") });
+        Assert.Contains("cmbInEx", b.Html);
+    }
+
+    [Fact]
+    public void TextThatIsNoNumberOrAClearedBoxDoesNotStopThePage()
+    {
+        // Back from the catalogue; a cleared diameter switched to inch, then a length that is no number.
+        var b = Search("1", "1.5", "IN", "12", "15", "btnMM").Get("ToolRecommed.aspx");
+        b.Change("rdbDlst", "inch", "txtDiameter", "");
+        Assert.Equal("inch", b.Value("rdbDlst"));
+        b.Change("rdbLenlst", "inch", "txtLength", "abc");
+        Assert.Equal("inch", b.Value("rdbLenlst"));
+        Assert.Null(b.ClickImage("btnMM", "txtLength", "abc").Redirect);
+    }
+
+    [Fact]
     public void InchRadioConvertsTheTypedDiameter()
     {
         var b = Recommendation().Change("cmbThread", "1").Change("cmbTPI", "1.5").Change("cmbInEx", "IN");

@@ -19,12 +19,13 @@ public class SettingsTests
     double cycleTime;
 
     /// <summary>
-    /// ISO 1.5 mm internal, 12 x 15 mm; the first tool of the family; the material on CNCPost;
-    /// Next to SysRequirement.aspx.
+    /// ISO 1.5 mm internal, 12 x 15 mm; the first tool of the family (and its details); the
+    /// material on CNCPost; Next to SysRequirement.aspx.
     /// </summary>
-    Browser ToSysRequirement(string family, string material)
+    Browser ToSysRequirement(string family, string material, bool throughDetails = false)
     {
         var b = site.CatalogueTool("12", "15", family);
+        if (throughDetails) b.ClickImage("btnToolDetails");
         b.ClickImage("btnPostProcessor");
         b.Change("cmbMaterialG", material);
         cycleTime = double.Parse(Regex.Match(b.Html, "id=\"spnCycleTime\">([^<]*)<").Groups[1].Value, Inv);
@@ -68,7 +69,8 @@ public class SettingsTests
     [Fact]
     public void ChamferMustBeAboveZeroUpToTheToolsMaximum()
     {
-        // MTH 0760 C15 1.5 ISO: (Tools_Int_Min 11 - Tools_DD 7.6) / 2 = 1.7.
+        // MTH 0760 C15 1.5 ISO: (Tools_Int_Min 11 - Tools_DD 7.6) / 2 = 1.7, also through its details.
+        Assert.Equal("MAX 1.7 x 45°", ToSysRequirement("14", "1", true).Text("lblCham"));
         var b = ToSysRequirement("14", "1");
         Assert.Equal("MAX 1.7 x 45°", b.Text("lblCham"));
         string warning = "Please enter a chamfer width above 0 and not larger than the maximum shown.";
