@@ -385,7 +385,7 @@ public partial class ToolRecommed : System.Web.UI.Page
          }
 
          // Text that is not a number is left to the validator, and nothing is converted.
-         if (txtDiameter.Text != "" && !double.TryParse(txtDiameter.Text, out Dval))
+         if (txtDiameter.Text != "" && txtDiameter.Text != "0" && !double.TryParse(txtDiameter.Text, out Dval))
          {
              return;
          }
@@ -436,7 +436,7 @@ public partial class ToolRecommed : System.Web.UI.Page
              Lval = Convert.ToDouble(Session["Lval"]);
          }
 
-         if (txtLength.Text != "" && !double.TryParse(txtLength.Text, out Lval))
+         if (txtLength.Text != "" && txtLength.Text != "0" && !double.TryParse(txtLength.Text, out Lval))
          {
              return;
          }
