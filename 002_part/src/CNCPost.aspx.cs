@@ -156,7 +156,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
                     + "WHERE MilltoolsInserts_OrderingCode = ?", con1);
                 thd1.Parameters.AddWithValue("?", SqlText(clsUserDetails.OrderCode));
 
-                pictureNo = thd1.ExecuteScalar().ToString();
+                pictureNo = Convert.ToString(thd1.ExecuteScalar());
 
                 con1.Close();
             }
@@ -438,7 +438,8 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             {
                 if (clsUserDetails.OrderInsert == null)
                 {
-                    clsUserDetails.OrderInsert = thd2.ExecuteScalar().ToString();
+                    // No matching insert leaves the code null, as it was.
+                    clsUserDetails.OrderInsert = thd2.ExecuteScalar() as string;
                 }
                 else
                 {
@@ -691,6 +692,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             }
             catch(Exception ex)
             {
+                Utilities.Show(ex.Message);
             }
         }
     }
@@ -1060,7 +1062,8 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             iInsertsNumber = tool.Tools_NoOfFlutes;
         }
 
-        return Math.Round(i_N_RPM * iInsertsNumber * d_Fz, 0);
+        // Whole mm/min; inch/min keep 3 decimals, as the unit switch shows them.
+        return Math.Round(i_N_RPM * iInsertsNumber * d_Fz, whichRbtisPress == "mm" ? 0 : 3);
     }
 
     /// <summary>
@@ -1093,9 +1096,10 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             return;
         }
         // Changing the carbide grade resets machinability to value "5". Vc then depends on the
-        // grade, because getMachinabilityVC scales for IC928.
+        // grade, because getMachinabilityVC scales for IC928. Its m/min are shown in ft/min while
+        // the display is in inch.
         cmbMachinability.SelectedValue = "5";
-        txtCD_Vc.Text = getMachinabilityVC();  //fill Vc matrial                
+        txtCD_Vc.Text = whichRbtisPress == "mm" ? getMachinabilityVC() : Math.Round(Convert.ToDouble(getMachinabilityVC()) * 3.2808, 2).ToString("0.00");  //fill Vc matrial
         txtCD_Vc_TextChanged(sender, e);
         valVC = Convert.ToDouble(txtCD_Vc.Text);  //convert vc string to double
     }
@@ -1385,9 +1389,10 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
         {
             if (cmbMaterialG.SelectedItem.Value != "-1")
             {
-                this.txtCD_Fz.Text = getMachinabilityFZ();
+                // The table values are metric; the inch display shows them in inch/tooth and ft/min.
+                this.txtCD_Fz.Text = whichRbtisPress == "mm" ? getMachinabilityFZ() : Math.Round(Convert.ToDouble(getMachinabilityFZ()) / 25.4, 5).ToString("0.00000");
                 this.txtCD_Fz_TextChanged(sender, e);
-                this.txtCD_Vc.Text = getMachinabilityVC();
+                this.txtCD_Vc.Text = whichRbtisPress == "mm" ? getMachinabilityVC() : Math.Round(Convert.ToDouble(getMachinabilityVC()) * 3.2808, 2).ToString("0.00");
                 this.txtCD_Vc_TextChanged(sender, e);
                 valVC = Convert.ToDouble(this.txtCD_Vc.Text);
                 this.txtCD_N_TextChanged(sender, e);           //claulate vf
@@ -1451,9 +1456,8 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
                 valVC = valVC * 3.2808;
                 valVf = valVf / 25.4;
 
-                // fz is rounded to 5 decimals but shown with 4, for example 0.00394 shows as
-                // 0.0039.
-                this.txtCD_Fz.Text = Math.Round(valFZ, 5).ToString("0.0000");
+                // fz is rounded to and shown with 5 decimals, for example 0.00394.
+                this.txtCD_Fz.Text = Math.Round(valFZ, 5).ToString("0.00000");
                 this.txtCD_Vf.Text = Math.Round(valVf, 3).ToString("0.000");
                 this.txtCD_Vc.Text = Math.Round(valVC, 2).ToString("0.00");
                 whichRbtisPress = "inch";

@@ -43,6 +43,8 @@ public partial class ToolDetails : System.Web.UI.Page
         // This runs on every request, postbacks included, so btnDrawing_Click can rebuild the
         // picture URLs from pictureNo.
         pictureNo = "";
+        // Without the details Page_Load sends the user back (CheckRequiredSession).
+        if (clsUserDetails == null) return;
 
         OleDbConnection myConnection;
         OleDbCommand myCommand;
@@ -74,7 +76,7 @@ public partial class ToolDetails : System.Web.UI.Page
                     using (myCommand = new OleDbCommand(str, myConnection))
                     {
                         myCommand.Parameters.AddWithValue("?", clsUserDetails.OrderCode ?? string.Empty);
-                        pictureNo = myCommand.ExecuteScalar().ToString();
+                        pictureNo = Convert.ToString(myCommand.ExecuteScalar());
                     }
                     myConnection.Close();
                 }
@@ -91,9 +93,8 @@ public partial class ToolDetails : System.Web.UI.Page
             else if (clsUserDetails.FamilyId == 13)
             {
                 // Only the last two characters of the picture number name the side image, for
-                // example "1234" gives "34_draw.jpg". This needs a picture number of at least two
-                // characters.
-                string tempPictureNo = pictureNo.ToString().Substring(pictureNo.ToString().Length - 2);
+                // example "1234" gives "34_draw.jpg". A shorter picture number is used whole.
+                string tempPictureNo = pictureNo.Substring(Math.Max(0, pictureNo.Length - 2));
                 imgSima.ImageUrl = "~/Graphics_Data/toolPic/" + tempPictureNo + "_draw.jpg";
             }
             else
@@ -140,7 +141,7 @@ public partial class ToolDetails : System.Web.UI.Page
             {
                 // For search family "13" the holder query returns only the ordering code and the
                 // unit, so the reader below must use the matching column positions.
-                if (((ToolSearchData)Session["ToolSearch_Data"]).FamilyValue != "13")
+                if ((Session["ToolSearch_Data"] as ToolSearchData)?.FamilyValue != "13")
                 {
                     // Dummy_dth keeps the column count and order equal to the tools query, so one
                     // reader mapping serves all three sources.
@@ -196,7 +197,7 @@ public partial class ToolDetails : System.Web.UI.Page
                             {
                                 myLornedorClassLibrary.Tools.UserThreadDetails clsUserDetail = new myLornedorClassLibrary.Tools.UserThreadDetails();
 
-                                if (((ToolSearchData)Session["ToolSearch_Data"]).FamilyValue != "13")
+                                if (this.tableType != TableType.Holders || (Session["ToolSearch_Data"] as ToolSearchData)?.FamilyValue != "13")
                                 {
 
                                     clsUserDetail.FamilyId = reader.GetInt32(0);
@@ -353,8 +354,8 @@ public partial class ToolDetails : System.Web.UI.Page
                 Session["Tools"] = dt;
             }
             
-            // Each ordering code maps to the inserts table shown for it. Hashtable.Add throws on a
-            // repeated key, and every pass uses the same key.
+            // Each ordering code maps to the inserts table shown for it; a later pass for the same
+            // code replaces its entry.
             Hashtable tools = new Hashtable();
             for (int i = 0; i < ((DataTable)Session["Tools"]).Rows.Count; i++)
             {
@@ -440,9 +441,9 @@ public partial class ToolDetails : System.Web.UI.Page
 
                             this.gvToolDetails2.DataSource = table;
                             this.gvToolDetails2.DataBind();
-                            tools.Add(clsUserDetails.OrderCode, table);
+                            tools[clsUserDetails.OrderCode] = table;
                         }
-                        catch (Exception) { }
+                        catch (Exception ex) { AddErrorMessage(ex.Message); }
                     }
                     else
                     {
@@ -488,7 +489,7 @@ public partial class ToolDetails : System.Web.UI.Page
                         str += " ORDER BY MillToolsInserts_Pitch ASC";
                         PopulateGridFromSqlStatement(this.gvToolDetails2, str);
 
-                        tools.Add(clsUserDetails.OrderCode, this.gvToolDetails2.DataSource);
+                        tools[clsUserDetails.OrderCode] = this.gvToolDetails2.DataSource;
 
                     }
 
@@ -758,10 +759,10 @@ public partial class ToolDetails : System.Web.UI.Page
                 OleDbConnection conn = myLornedorClassLibrary.Data.ConnectTODB.OpenConn();
                 OleDbCommand cmd = new OleDbCommand(TableName, conn);
                 cmd.Parameters.AddWithValue("?", clsUserDetails.OrderCode ?? string.Empty);
-                ordCode = cmd.ExecuteScalar().ToString();
+                ordCode = Convert.ToString(cmd.ExecuteScalar());
                 OleDbCommand cmd2 = new OleDbCommand(" SELECT MillToolsInserts_In_Ex FROM MillToolsInserts WHERE MillToolsInserts_OrderingCode = ?", conn);
                 cmd2.Parameters.AddWithValue("?", ordCode);
-                InEx = cmd2.ExecuteScalar().ToString();
+                InEx = Convert.ToString(cmd2.ExecuteScalar());
                 conn.Close();
             }
             else if (clsUserDetails.FamilyId == 13)

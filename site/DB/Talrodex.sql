@@ -189,8 +189,8 @@ INSERT INTO MultiMasterShanks VALUES
 
 -- Tool holders. A insert size (for DTR the insert length, shown as L), D cutting diameter
 -- (for SLE the ring's bore), D1 shank, D2 neck, L overall, L1 reach (0 = any depth), picNo 411
--- marks SRS shells. [Size], Insert_IC and Pitch (shown as Y) are read for DTR. Family 15 has a
--- holder for dtViewSpecial("15"/"19") and no ToolsFamily row (no page lists it).
+-- marks SRS shells (NULL: no picture). [Size], Insert_IC and Pitch (shown as Y) are read for DTR.
+-- Family 15 has a holder for dtViewSpecial("15"/"19") and no ToolsFamily row (no page lists it).
 CREATE TABLE MillToolsHolder (
   MillToolsHolder_Id INTEGER PRIMARY KEY,
   MillToolsHolder_OrderingCode TEXT NOT NULL UNIQUE,
@@ -203,7 +203,7 @@ CREATE TABLE MillToolsHolder (
   MillToolsHolder_L DOUBLE NOT NULL,
   MillToolsHolder_L1 DOUBLE NOT NULL,
   MillToolsHolder_NoOfInserts INTEGER NOT NULL,
-  MillToolsHolder_picNo INTEGER NOT NULL,
+  MillToolsHolder_picNo INTEGER,
   [Size] INTEGER NOT NULL,
   Insert_IC DOUBLE NOT NULL DEFAULT 0,
   Pitch DOUBLE NOT NULL DEFAULT 0
@@ -222,7 +222,8 @@ INSERT INTO MillToolsHolder VALUES
 (11,'SRS 0019 C20 14 040',11,'mm',14,19,20,19,90,40,3,411,14,0,0),
 (12,'DTR 0014 C16 11 040',13,'mm',11,14,16,13,120,40,1,413,11,6.35,1.2),
 (13,'DTR 0016 C16 11 060',13,'mm',11,16,16,15,140,60,1,410,11,6.35,1.4),
-(14,'CMT 0012 C12 16 030',15,'mm',16,12,12,11,80,30,1,415,16,0,0);
+(14,'CMT 0012 C12 16 030',15,'mm',16,12,12,11,80,30,1,415,16,0,0),
+(15,'SR 0020 C16 14 040',4,'mm',14,20,16,18,120,40,1,NULL,14,0,0);
 
 -- Inserts, joined to holders on A. Z is the number of teeth (pitches cut per pass).
 CREATE TABLE MillToolsInserts (
@@ -251,7 +252,8 @@ INSERT INTO MillToolsInserts VALUES
 (6,'SRI 21 I 2.0 ISO',4,1,'mm','IN',2.0,21,10,3.5,4.76,0.5,10,454,''),
 (7,'SRI 21 - 11 BSPT',4,4,'inch','INEX',11,21,9,3.5,4.76,0.5,9,455,''),
 (8,'SRI 30 I 3.0 ISO',9,1,'mm','IN',3.0,30,10,5.0,6.35,0.75,10,951,''),
-(9,'SRI 30 E 3.0 ISO',9,1,'mm','EX',3.0,30,10,5.0,6.35,0.75,10,952,'');
+(9,'SRI 30 E 3.0 ISO',9,1,'mm','EX',3.0,30,10,5.0,6.35,0.75,10,952,''),
+(10,'SRI 14 - 14 NPS',4,8,'inch','INEX',14,14,7,2.6,3.97,0.375,7,456,'');
 
 -- Holder-to-insert links for DTR (family 13, 15) and, in the _SCMT table, family 19.
 -- MTIOrderCode lists inserts separated by '=', each with seven ':' fields: name, IN/EX/INEX,

@@ -100,7 +100,7 @@ public class CncPostTests
 
         b.Change("rdbMmInch", "inch");
         Shown(Math.Round(vc * 3.2808, 2), b, "txtCD_Vc");
-        Assert.Equal(Math.Round(fz / 25.4, 5).ToString("0.0000", Inv), b.Value("txtCD_Fz"));
+        Assert.Equal(Math.Round(fz / 25.4, 5).ToString("0.00000", Inv), b.Value("txtCD_Fz"));
         Shown(Math.Round(vf / 25.4, 3), b, "txtCD_Vf");
         Assert.Equal("ft/min", b.Text("lblftMin"));
         Assert.DoesNotContain("lblmMin", b.Html);
@@ -117,6 +117,48 @@ public class CncPostTests
         b.Change("rdbMmInch", "inch").Change("cmbMaterialG", "5");
         Assert.Equal("mm", b.Value("rdbMmInch"));
         Assert.Equal("m/min", b.Text("lblmMin"));
+    }
+
+    /// <summary>Vc (m/min) is shown in ft/min; N and Vf follow from the inch values shown.</summary>
+    static void InchData(Browser b, double vc, double diameter, double teeth)
+    {
+        Shown(Math.Round(vc * 3.2808, 2), b, "txtCD_Vc");
+        double n = N(Num(b, "txtCD_Vc") / 3.2808, diameter);
+        Shown(n, b, "txtCD_N");
+        Shown(Math.Round(n * teeth * Num(b, "txtCD_Fz"), 3), b, "txtCD_Vf");
+        Assert.Equal("ft/min", b.Text("lblftMin"));
+    }
+
+    [Fact]
+    public void GradeOrMachinabilityChangedInInchKeepsInchData()
+    {
+        // Grade IC928 on the MT tool: 88% of the table Vc.
+        var b = Open("1");
+        b.Change("cmbMaterialG", "1").Change("rdbMmInch", "inch").Change("cmbMT", "5");
+        var tool = Row("SELECT Tools_DD, Tools_NoOfFlutes FROM Tools WHERE Tools_OrderingCode='" + Solid + "'");
+        var speed = Row("SELECT Vc_Min, Vc_Max FROM CarbideGradesANDspeedSelection WHERE Family_Id=1 AND Materials_Id=1");
+        InchData(b, Vc(speed[0], speed[1], 5) * 0.88, tool[0], tool[1]);
+
+        // Machinability 10 on the SR holder: the top Vc and the fz of level 10, in inch.
+        b = Open("4");
+        b.Change("cmbMaterialG", "1").Change("rdbMmInch", "inch").Change("cmbMachinability", "10");
+        var holder = Row("SELECT MillToolsHolder_D, MillToolsHolder_NoOfInserts FROM MillToolsHolder WHERE MillToolsHolder_OrderingCode='" + Holder + "'");
+        speed = Row("SELECT Vc_Min, Vc_Max FROM CarbideGradesANDspeedSelection WHERE Family_Id=4 AND Materials_Id=1");
+        double fz = Row("SELECT Mach10 FROM MachinabilityEx WHERE id=1")[0];
+        Assert.Equal(Math.Round(fz / 25.4, 5).ToString("0.00000", Inv), b.Value("txtCD_Fz"));
+        InchData(b, speed[1], holder[0], holder[1]);
+    }
+
+    [Fact]
+    public void HolderWithoutInsertForTheThreadOpens()
+    {
+        // NPS 1/2 internal: the inch SR holder is listed for its INEX NPS insert, which the post
+        // processor's insert query (IN only for NPS on SR) does not match.
+        var b = site.NewBrowser().Get("MainMenu.aspx").ClickImage("btnToolRecommendation");
+        b.Change("cmbThread", "8").Change("cmbSize", "0.5").Change("cmbInEx", "IN").ClickImage("btnCatalog").ClickImage("btnInch");
+        b.Post("__EVENTTARGET", "ctl00$MainContent$dgToolsInch", "__EVENTARGUMENT", "Select$0").ClickImage("btnPostProcessor");
+        Assert.Equal("SR 0500 C500 14 125", b.Value("txtOrderCode"));
+        Assert.True(Num(b.Change("cmbMaterialG", "1"), "txtCD_Vf") > 0);
     }
 
     [Fact]

@@ -42,8 +42,13 @@ public class DetailsTests
     Browser FromSearch(string family, string code, Browser b = null)
     {
         b = (b ?? site.NewBrowser()).Get("MainMenu.aspx").ClickImage("btnToolSearch").Change("cmbFamilies", family);
-        string href = Regex.Match(b.Html, "<a href=\"([^\"]*)\">" + Regex.Escape(code) + "</a>").Groups[1].Value;
-        return b.Get(WebUtility.HtmlDecode(href));
+        return b.Get(Link(b, code));
+    }
+
+    // The details link of the item listed under the code on the search page.
+    static string Link(Browser b, string code)
+    {
+        return WebUtility.HtmlDecode(Regex.Match(b.Html, "<a href=\"([^\"]*)\">" + Regex.Escape(code) + "</a>").Groups[1].Value);
     }
 
     [Theory]
@@ -125,5 +130,34 @@ public class DetailsTests
         Assert.Equal(before, Rows(b, "gvToolDetails1"));
         Assert.Equal("Solid carbide thread mills 60° (MT)", Family(b));
         Assert.Equal("Graphics_Data/toolPic/101_draw.jpg", Src(b, "imgToolPic"));
+    }
+
+    [Fact]
+    public void WithoutUserDetailsGoesBackToStartPage()
+    {
+        Assert.EndsWith("/Default.aspx", site.NewBrowser().Get("ToolDetails.aspx").Redirect);
+    }
+
+    [Fact]
+    public void LinkOpensItsItemWhateverTheSearchHolds()
+    {
+        // A tool link of the MT search, opened after the search moved on to DTR (family 13).
+        var b = site.NewBrowser().Get("MainMenu.aspx").ClickImage("btnToolSearch").Change("cmbFamilies", "1");
+        string link = Link(b, "MT 0760 C22 1.5 ISO");
+        b.Change("cmbFamilies", "13").Get(link);
+        Assert.Equal(new[] { "MT 0760 C22 1.5 ISO|1.5|8|7.6|3|22|64" }, Rows(b, "gvToolDetails1"));
+        // A holder link opened in a session with no search.
+        b = site.NewBrowser().Get("ToolDetails.aspx?id=1&table=mth");
+        Assert.Equal(new[] { "SR 0016 C16 14 030|14|16|16|14.5|110|30" }, Rows(b, "gvToolDetails1"));
+    }
+
+    [Fact]
+    public void HolderWithoutPictureNumberIsShown()
+    {
+        // SR 0020 has no picture number and no insert carries its code: no picture.
+        var b = FromSearch("4", "SR 0020 C16 14 040");
+        Assert.Equal(new[] { "SR 0020 C16 14 040|14|20|16|18|120|40" }, Rows(b, "gvToolDetails1"));
+        Assert.Equal("", Src(b, "imgToolPic"));
+        Assert.Equal("SR 0020 C16 14 040", b.Get("CNCPost.aspx").Value("txtOrderCode"));
     }
 }
