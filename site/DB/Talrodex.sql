@@ -167,7 +167,8 @@ INSERT INTO Tools (Tools_id, Tools_OrderingCode, Tools_ToolsFamily_id, Tools_Thr
 (30,'MMT 0780 1.5 ISO T08',51,1,'ISO','mm','IN',1.5, 0,0,0,0,0,0, 8,7.8,15,0,20,10, 3,1.0,-1,5101,NULL),
 (31,'MMT 0780 ISO T08',51,1,'ISO','mm','INEX',0, 1.5,2.0,1.5,2.0,0,0, 8,7.8,15,0,20,10, 3,1.0,-1,5101,'1.5-2.0'),
 (32,'MMT 1400 16 UN T12',51,2,'UN','mm','IN',16, 0,0,0,0,0,0, 12,14,18,0,24,17, 4,1.0,-1,5102,NULL),
-(33,'MMT 1200 16 UN T12',51,2,'UN','mm','INEX',16, 0,0,0,0,0,0, 12,12,18,0,24,15, 4,1.0,-1,5102,'notForInchShanks');
+(33,'MMT 1200 16 UN T12',51,2,'UN','mm','INEX',16, 0,0,0,0,0,0, 12,12,18,0,24,15, 4,1.0,-1,5102,'notForInchShanks'),
+(34,'MTI 0380 C19 A60',8,2,'UN','inch','INEX',0, 0,0,0,0,18,28, 0.375,0.38,0.75,0,2.5,0.45, 3,1.0,-1,803,NULL);
 
 -- Master shanks for the MMT heads, joined on MMTShank_Type = Right(Tools_OrderingCode,3).
 -- Values in the shank's own unit (h1 in inch for inch shanks).
@@ -240,7 +241,7 @@ CREATE TABLE MillToolsInserts (
   MillToolsInserts_IC_Inch DOUBLE NOT NULL,
   MillToolsInserts_NoOfTeeth INTEGER NOT NULL,
   MillToolsInserts_picNo INTEGER NOT NULL,
-  MillToolsInserts_Remarks TEXT NOT NULL DEFAULT ''
+  MillToolsInserts_Remarks TEXT
 );
 INSERT INTO MillToolsInserts VALUES
 (1,'SRI 14 I 1.5 ISO',4,1,'mm','IN',1.5,14,9,2.6,3.97,0.375,9,451,''),
@@ -251,7 +252,8 @@ INSERT INTO MillToolsInserts VALUES
 (6,'SRI 21 I 2.0 ISO',4,1,'mm','IN',2.0,21,10,3.5,4.76,0.5,10,454,''),
 (7,'SRI 21 - 11 BSPT',4,4,'inch','INEX',11,21,9,3.5,4.76,0.5,9,455,''),
 (8,'SRI 30 I 3.0 ISO',9,1,'mm','IN',3.0,30,10,5.0,6.35,0.75,10,951,''),
-(9,'SRI 30 E 3.0 ISO',9,1,'mm','EX',3.0,30,10,5.0,6.35,0.75,10,952,'');
+(9,'SRI 30 E 3.0 ISO',9,1,'mm','EX',3.0,30,10,5.0,6.35,0.75,10,952,''),
+(10,'SRI 30 I 8 UN',9,2,'inch','IN',8,30,4,5.0,6.35,0.75,4,951,NULL);
 
 -- Holder-to-insert links for DTR (family 13, 15) and, in the _SCMT table, family 19.
 -- MTIOrderCode lists inserts separated by '=', each with seven ':' fields: name, IN/EX/INEX,

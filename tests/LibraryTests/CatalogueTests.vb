@@ -73,6 +73,7 @@ Public Class CatalogueTests
     <InlineData("MTI", 1, "mm", "IN", 2.0, 16, 16, "MTI 0740 C16 A60|MTI 0800 C20 A60|MTI 1200 C25 A60")>
     <InlineData("MTI", 2, "mm", "IN", 16, 20, 20, "MTI 1400 C22 A60")>
     <InlineData("MTI", 1, "mm", "IN", 3.0, 16, 16, "")>
+    <InlineData("MTI", 2, "inch", "IN", 20, 0.5, 0.5, "MTI 0380 C19 A60")>
     <InlineData("SR", 1, "mm", "IN", 1.5, 30, 30, "SR 0016 C16 14 030|SR 0018 C16 14 045")>
     <InlineData("SR", 1, "mm", "IN", 3.0, 30, 30, "")>
     <InlineData("SLE", 1, "mm", "EX", 2.0, 20, 20, "SLE 0022 C20 14 025|SLE 0026 C25 14 035")>
@@ -149,6 +150,31 @@ Public Class CatalogueTests
         ' No insert for the search: nothing is loaded.
         Dim none As New Tools_Inserts(14, 3.0, 1, "IN")
         Assert.Null(none.MillToolsInserts_OrderingCode)
+        ' An insert without remarks loads by id and by code.
+        byId.getDetails(10)
+        Assert.Null(byId.MillToolsInserts_Remarks)
+        Dim byCode As New Tools_Inserts
+        byCode.getDetails("SRI 30 I 8 UN")
+        Assert.Equal(10, byCode.MillToolsInserts_Id)
+        Assert.Null(byCode.MillToolsInserts_Remarks)
+    End Sub
+
+    <Fact>
+    Public Sub Connection_AnotherThreadsQueryLeavesThisThreadsReaderOpen()
+        Dim rd = dataRead.getdataReader("SELECT ThreadProfile_Id FROM ThreadProfile ORDER BY ThreadProfile_Id")
+        Assert.True(rd.Read())
+        Dim other As New Threading.Thread(Sub() DtSet.FillDtSet("SELECT Tools_id FROM Tools", "tools"))
+        other.Start()
+        other.Join()
+        Assert.True(rd.Read())
+        rd.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DtView_ClosesItsConnection()
+        Dim conn = ConnectTODB.OpenConn()
+        SelectSRToolsQuery(Thread(1, "mm", "IN", 1.5, 30, 30))
+        Assert.Equal(ConnectionState.Closed, conn.State)
     End Sub
 
     <Fact>

@@ -32,6 +32,8 @@ Public Class RulesTests
         ' C12 G60 takes 1.6 x pitch: 20 + 1.6 * 1.5 = 22.4.
         Assert.False(ins.ParseData("C12 G60:IN:1.5::1:1:20", "", "mm", 1, 22, 1, 1.5, "IN", found))
         Assert.True(ins.ParseData("C12 G60:IN:1.5::1:1:20", "", "mm", 1, 22.4, 1, 1.5, "IN", found))
+        ' An entry without a diameter field is checked with the holder's diameter.
+        Assert.True(ins.ParseData("C12 G60:IN:1.5::1:1", "", "mm", 20, 22.4, 1, 1.5, "IN", found))
         ' External threads have no hole to fit.
         Assert.True(ins.ParseData("C12 G60:EX:1.5::1:1:20", "", "mm", 1, 22, 1, 1.5, "EX", found))
     End Sub
@@ -39,6 +41,7 @@ Public Class RulesTests
     <Theory>
     <InlineData("C12 G60", "", "mm", 10, 13.2, 1, 2, True)>
     <InlineData("C12 G60", "", "mm", 10, 13.1, 1, 2, False)>
+    <InlineData("C18 G60", "", "mm", 10, 13.2, 1, 2, True)>
     <InlineData("C12 G60" & vbCrLf, "", "mm", 10, 13.3, 1, 2, True)>
     <InlineData("OTHER", "", "mm", 10, 13.3, 1, 2, False)>
     <InlineData("OTHER", "", "mm", 10, 12.7, 2, 16, True)>

@@ -838,12 +838,13 @@ Namespace Data
                 E = clsUserDetails.ThreadOD_mm
                 P = clsUserDetails.TpiInMM
             Else
-                ' Inch threads take the inch diameter and Tpi. The exceptions are profile 14, and
-                ' profile 1 with family 17, which take ThreadOD_mm and TpiInMM. Within each branch
-                ' E and P are always read in the same unit.
+                ' Inch threads take the inch diameter and the pitch in inch (TpiInMM / 25.4, so 20
+                ' TPI gives 0.05). The exceptions are profile 14, and profile 1 with family 17,
+                ' which take ThreadOD_mm and TpiInMM. Within each branch E and P are always read in
+                ' the same unit.
                 If clsUserDetails.ThreadProfileId <> 14 AndAlso (clsUserDetails.ThreadProfileId <> 1 OrElse mToolProf <> 17) Then
                     E = clsUserDetails.ThreadOD_Inch
-                    P = clsUserDetails.Tpi
+                    P = clsUserDetails.TpiInMM / 25.4
                 Else
                     E = clsUserDetails.ThreadOD_mm
                     P = clsUserDetails.TpiInMM

@@ -11,9 +11,10 @@ Namespace Data
 Public Module ConnectTODB
 
     ''' <summary>
-    ''' One connection is shared by every caller in the application.
+    ''' One connection per thread, shared by every caller on that thread, so requests served at
+    ''' the same time do not open, close or dispose each other's connection.
     ''' </summary>
-    Private connection As OleDbConnection = Nothing
+    <ThreadStatic> Private connection As OleDbConnection = Nothing
 
 
     ''' <summary>

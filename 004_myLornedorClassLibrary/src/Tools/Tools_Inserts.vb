@@ -258,7 +258,7 @@ Namespace Tools
             ' must stay unique.
             Dim ddlMill21InsPitchArr As New Dictionary(Of String, Double)
             ddlMill21InsPitchArr.Add("C12 G60", 1.6)
-            ddlMill21InsPitchArr.Add("C18 G60", 16)
+            ddlMill21InsPitchArr.Add("C18 G60", 1.6)
             ddlMill21InsPitchArr.Add("C25 N60", 1.55)
             ddlMill21InsPitchArr.Add("C25 Q60", 1.55)
             ddlMill21InsPitchArr.Add("C10 G55", 1.65)
@@ -354,7 +354,7 @@ Namespace Tools
                     ' The diameter check runs only when a positive holder diameter was passed and
                     ' the thread is not external. A failing entry is skipped before it can score.
                     If tmpDia > 0 AndAlso INEX <> "EX" Then
-                        If arrInsert.Length > 5 Then
+                        If arrInsert.Length > 6 Then
                             tmpDia = Double.Parse(arrInsert(6))
                         End If
                         If Not CheckIfDiamOK(arrInsert(0), tmpExc, mmORinch, tmpDia, userDiam, ProfInsID, Pitch) Then
@@ -829,6 +829,7 @@ nextItem:
                 End If
             Next
 
+            conn.Close()
             Return New DataView(tblFilter)
         End Function
 
@@ -846,7 +847,7 @@ nextItem:
             Me._strMillToolsInserts_OrderingCode = rd("MillToolsInserts_OrderingCode")
             Me._strMillToolsInserts_mmORinch = rd("MillToolsInserts_mmORinch")
             Me._strMillToolsInserts_In_Ex = rd("MillToolsInserts_In_Ex")
-            Me._strMillToolsInserts_Remarks = rd("MillToolsInserts_Remarks")
+            Me._strMillToolsInserts_Remarks = If(IsDBNull(rd("MillToolsInserts_Remarks")), Nothing, rd("MillToolsInserts_Remarks"))
             Me._strThreadProfile_Name = rd("ThreadProfile_Name")
             Me._strToolsFamily_Name = rd("ToolsFamily_Name")
             Me._dMillToolsInserts_Pitch = rd("MillToolsInserts_Pitch")
@@ -873,7 +874,7 @@ nextItem:
             Me._strMillToolsInserts_OrderingCode = rd("MillToolsInserts_OrderingCode")
             Me._strMillToolsInserts_mmORinch = rd("MillToolsInserts_mmORinch")
             Me._strMillToolsInserts_In_Ex = rd("MillToolsInserts_In_Ex")
-            Me._strMillToolsInserts_Remarks = rd("MillToolsInserts_Remarks")
+            Me._strMillToolsInserts_Remarks = If(IsDBNull(rd("MillToolsInserts_Remarks")), Nothing, rd("MillToolsInserts_Remarks"))
             Me._strThreadProfile_Name = rd("ThreadProfile_Name")
             Me._strToolsFamily_Name = rd("ToolsFamily_Name")
             Me._dMillToolsInserts_Pitch = rd("MillToolsInserts_Pitch")
