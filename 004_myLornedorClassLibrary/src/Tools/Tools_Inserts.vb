@@ -45,7 +45,7 @@ Namespace Tools
         ''' <param name="INEX">"IN" - Internal; "EX" - External</param>
         ''' <remarks></remarks>
         Public Sub New(ByVal A As Integer, ByVal Pitch As Double, ByVal Profile_Id As Integer, ByVal INEX As String)
-            Dim tmpId As String = myLornedorClassLibrary.Data.dataFunction.bringVal("SELECT MillToolsInserts_OrderingCode as `Ordering Code`  FROM MillToolsInserts  WHERE MillToolsInserts_A=" & A & " AND MillToolsInserts_Pitch =" & Pitch & " AND MillToolsInserts_ThreadProfile_Id=" & Profile_Id & " AND (MillToolsInserts_In_Ex = 'INEX' OR MillToolsInserts_In_Ex = '" & Replace(INEX, "'", "''") & "')")
+            Dim tmpId As String = myLornedorClassLibrary.Data.dataFunction.bringVal("SELECT MillToolsInserts_OrderingCode as `Ordering Code`  FROM MillToolsInserts  WHERE MillToolsInserts_A=" & A & " AND MillToolsInserts_Pitch =" & Pitch.ToString.Replace(",", ".") & " AND MillToolsInserts_ThreadProfile_Id=" & Profile_Id & " AND (MillToolsInserts_In_Ex = 'INEX' OR MillToolsInserts_In_Ex = '" & Replace(INEX, "'", "''") & "')")
             If tmpId <> "" Then
                 ' tmpId is a String, so this calls the ordering-code overload of getDetails, not
                 ' the integer-id one. When the lookup returns an empty string, no details are
@@ -102,7 +102,7 @@ Namespace Tools
                 ' the pitch value. For example, with pitch 1.5 the condition becomes
                 ' "MillToolsHolder_D+(1.7*1.5) <= 20".
                 myQuery += " AND " & MTH_D(ProfileId, FamilyId, mmORinch, UserDiameter, Pitch, InEx)(0)
-                myQuery = myQuery.Replace("MillToolsInserts_Pitch", Pitch.ToString)
+                myQuery = myQuery.Replace("MillToolsInserts_Pitch", Pitch.ToString.Replace(",", "."))
             End If
 
             If FamilyId = "15" OrElse FamilyId = "19" Then
@@ -176,7 +176,7 @@ Namespace Tools
                         If ParseData(rowrdr.GetValue(0), rowrdr.GetValue(1), mmORinch, dTmpDecDTH, UserDiameter, ProfileId, Pitch, InEx, myTMPDT) Then
                             bDTHOK = True
                         End If
-                        If FamilyId = "15" OrElse FamilyId = "19" Then
+                        If (FamilyId = "15" OrElse FamilyId = "19") AndAlso myTMPDT IsNot Nothing Then
                             For Each strDTHOK In myTMPDT
                                 If strDTHOK IsNot Nothing Then
                                     ' outResult is dereferenced without a null check, so callers
@@ -838,26 +838,29 @@ nextItem:
             ' The result of Read is not checked. If no insert has this id, the first field access
             ' throws.
             rd.Read()
-            Me._iMillToolsInserts_Id = rd("MillToolsInserts_Id")
-            Me._iMillToolsInserts_A = rd("MillToolsInserts_A")
-            Me._iMillToolsInserts_Z = rd("MillToolsInserts_Z")
-            Me._iMillToolsInserts_ThreadProfile_Id = rd("MillToolsInserts_ThreadProfile_Id")
-            Me._iMillToolsInserts_ToolsFamily_id = rd("MillToolsInserts_ToolsFamily_id")
-            Me._iMillToolsInserts_picNo = rd("MillToolsInserts_picNo")
-            Me._strMillToolsInserts_OrderingCode = rd("MillToolsInserts_OrderingCode")
-            Me._strMillToolsInserts_mmORinch = rd("MillToolsInserts_mmORinch")
-            Me._strMillToolsInserts_In_Ex = rd("MillToolsInserts_In_Ex")
-            Me._strMillToolsInserts_Remarks = If(IsDBNull(rd("MillToolsInserts_Remarks")), Nothing, rd("MillToolsInserts_Remarks"))
-            Me._strThreadProfile_Name = rd("ThreadProfile_Name")
-            Me._strToolsFamily_Name = rd("ToolsFamily_Name")
-            Me._dMillToolsInserts_Pitch = rd("MillToolsInserts_Pitch")
-            Me._dMillToolsInserts_H = rd("MillToolsInserts_H")
-            Me._dMillToolsInserts_T = rd("MillToolsInserts_T")
-            ' Math.Round rounds halves to even. A 12 with pitch 1.5 gives 8; A 10 with pitch 4
-            ' gives 2.5, which rounds to 2. A pitch of 0 makes the quotient infinite, and the
-            ' conversion to Integer throws.
-            Me._iMillToolsInserts_numOfTooth = Math.Round(_iMillToolsInserts_A / _dMillToolsInserts_Pitch)
-            rd.Close()
+            Try
+                Me._iMillToolsInserts_Id = rd("MillToolsInserts_Id")
+                Me._iMillToolsInserts_A = rd("MillToolsInserts_A")
+                Me._iMillToolsInserts_Z = rd("MillToolsInserts_Z")
+                Me._iMillToolsInserts_ThreadProfile_Id = rd("MillToolsInserts_ThreadProfile_Id")
+                Me._iMillToolsInserts_ToolsFamily_id = rd("MillToolsInserts_ToolsFamily_id")
+                Me._iMillToolsInserts_picNo = rd("MillToolsInserts_picNo")
+                Me._strMillToolsInserts_OrderingCode = rd("MillToolsInserts_OrderingCode")
+                Me._strMillToolsInserts_mmORinch = rd("MillToolsInserts_mmORinch")
+                Me._strMillToolsInserts_In_Ex = rd("MillToolsInserts_In_Ex")
+                Me._strMillToolsInserts_Remarks = If(IsDBNull(rd("MillToolsInserts_Remarks")), Nothing, rd("MillToolsInserts_Remarks"))
+                Me._strThreadProfile_Name = rd("ThreadProfile_Name")
+                Me._strToolsFamily_Name = rd("ToolsFamily_Name")
+                Me._dMillToolsInserts_Pitch = rd("MillToolsInserts_Pitch")
+                Me._dMillToolsInserts_H = rd("MillToolsInserts_H")
+                Me._dMillToolsInserts_T = rd("MillToolsInserts_T")
+                ' Math.Round rounds halves to even. A 12 with pitch 1.5 gives 8; A 10 with pitch 4
+                ' gives 2.5, which rounds to 2. A pitch of 0 makes the quotient infinite, and the
+                ' conversion to Integer throws.
+                Me._iMillToolsInserts_numOfTooth = Math.Round(_iMillToolsInserts_A / _dMillToolsInserts_Pitch)
+            Finally
+                rd.Close()
+            End Try
         End Sub
 
         Public Sub getDetails(ByVal OrderingCode As String)
@@ -865,23 +868,26 @@ nextItem:
             ' The result of Read is not checked. If no insert has this ordering code, the first
             ' field access throws.
             rd.Read()
-            Me._iMillToolsInserts_Id = rd("MillToolsInserts_Id")
-            Me._iMillToolsInserts_A = rd("MillToolsInserts_A")
-            Me._iMillToolsInserts_Z = rd("MillToolsInserts_Z")
-            Me._iMillToolsInserts_ThreadProfile_Id = rd("MillToolsInserts_ThreadProfile_Id")
-            Me._iMillToolsInserts_ToolsFamily_id = rd("MillToolsInserts_ToolsFamily_id")
-            Me._iMillToolsInserts_picNo = rd("MillToolsInserts_picNo")
-            Me._strMillToolsInserts_OrderingCode = rd("MillToolsInserts_OrderingCode")
-            Me._strMillToolsInserts_mmORinch = rd("MillToolsInserts_mmORinch")
-            Me._strMillToolsInserts_In_Ex = rd("MillToolsInserts_In_Ex")
-            Me._strMillToolsInserts_Remarks = If(IsDBNull(rd("MillToolsInserts_Remarks")), Nothing, rd("MillToolsInserts_Remarks"))
-            Me._strThreadProfile_Name = rd("ThreadProfile_Name")
-            Me._strToolsFamily_Name = rd("ToolsFamily_Name")
-            Me._dMillToolsInserts_Pitch = rd("MillToolsInserts_Pitch")
-            Me._dMillToolsInserts_H = rd("MillToolsInserts_H")
-            Me._dMillToolsInserts_T = rd("MillToolsInserts_T")
-            Me._iMillToolsInserts_numOfTooth = Math.Round(_iMillToolsInserts_A / _dMillToolsInserts_Pitch)
-            rd.Close()
+            Try
+                Me._iMillToolsInserts_Id = rd("MillToolsInserts_Id")
+                Me._iMillToolsInserts_A = rd("MillToolsInserts_A")
+                Me._iMillToolsInserts_Z = rd("MillToolsInserts_Z")
+                Me._iMillToolsInserts_ThreadProfile_Id = rd("MillToolsInserts_ThreadProfile_Id")
+                Me._iMillToolsInserts_ToolsFamily_id = rd("MillToolsInserts_ToolsFamily_id")
+                Me._iMillToolsInserts_picNo = rd("MillToolsInserts_picNo")
+                Me._strMillToolsInserts_OrderingCode = rd("MillToolsInserts_OrderingCode")
+                Me._strMillToolsInserts_mmORinch = rd("MillToolsInserts_mmORinch")
+                Me._strMillToolsInserts_In_Ex = rd("MillToolsInserts_In_Ex")
+                Me._strMillToolsInserts_Remarks = If(IsDBNull(rd("MillToolsInserts_Remarks")), Nothing, rd("MillToolsInserts_Remarks"))
+                Me._strThreadProfile_Name = rd("ThreadProfile_Name")
+                Me._strToolsFamily_Name = rd("ToolsFamily_Name")
+                Me._dMillToolsInserts_Pitch = rd("MillToolsInserts_Pitch")
+                Me._dMillToolsInserts_H = rd("MillToolsInserts_H")
+                Me._dMillToolsInserts_T = rd("MillToolsInserts_T")
+                Me._iMillToolsInserts_numOfTooth = Math.Round(_iMillToolsInserts_A / _dMillToolsInserts_Pitch)
+            Finally
+                rd.Close()
+            End Try
         End Sub
 
         ''' <summary>
