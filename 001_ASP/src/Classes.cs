@@ -11,11 +11,15 @@ namespace Classes.Utilities
     /// </summary>
     public static class Logger
     {
+        // Requests served at the same time write the file one after another.
+        static readonly object fileLock = new object();
+
         public static void GetFileLog(string message)
         {
             string folder = Path.Combine(HttpRuntime.AppDomainAppPath, "App_Data");
             Directory.CreateDirectory(folder);
-            File.AppendAllText(Path.Combine(folder, "Talrodex.log"), DateTime.Now.ToString("s") + " " + message + Environment.NewLine);
+            lock (fileLock)
+                File.AppendAllText(Path.Combine(folder, "Talrodex.log"), DateTime.Now.ToString("s") + " " + message + Environment.NewLine);
         }
     }
 }
