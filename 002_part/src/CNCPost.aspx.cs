@@ -1099,7 +1099,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
         // grade, because getMachinabilityVC scales for IC928. Its m/min are shown in ft/min while
         // the display is in inch.
         cmbMachinability.SelectedValue = "5";
-        txtCD_Vc.Text = whichRbtisPress == "mm" ? getMachinabilityVC() : Math.Round(Convert.ToDouble(getMachinabilityVC()) * 3.2808, 2).ToString("0.00");  //fill Vc matrial
+        txtCD_Vc.Text = getMachinabilityVcShown();  //fill Vc matrial
         txtCD_Vc_TextChanged(sender, e);
         valVC = Convert.ToDouble(txtCD_Vc.Text);  //convert vc string to double
     }
@@ -1392,7 +1392,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
                 // The table values are metric; the inch display shows them in inch/tooth and ft/min.
                 this.txtCD_Fz.Text = whichRbtisPress == "mm" ? getMachinabilityFZ() : Math.Round(Convert.ToDouble(getMachinabilityFZ()) / 25.4, 5).ToString("0.00000");
                 this.txtCD_Fz_TextChanged(sender, e);
-                this.txtCD_Vc.Text = whichRbtisPress == "mm" ? getMachinabilityVC() : Math.Round(Convert.ToDouble(getMachinabilityVC()) * 3.2808, 2).ToString("0.00");
+                this.txtCD_Vc.Text = getMachinabilityVcShown();
                 this.txtCD_Vc_TextChanged(sender, e);
                 valVC = Convert.ToDouble(this.txtCD_Vc.Text);
                 this.txtCD_N_TextChanged(sender, e);           //claulate vf
@@ -1476,6 +1476,12 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
 
 
     #region MachinalValue
+
+    // Vc in the unit shown: m/min, or ft/min while the display is in inch.
+    private string getMachinabilityVcShown()
+    {
+        return whichRbtisPress == "mm" ? getMachinabilityVC() : Math.Round(Convert.ToDouble(getMachinabilityVC()) * 3.2808, 2).ToString("0.00");
+    }
 
     //get machinablity led by material
     public string getMachinabilityVC()
