@@ -26,14 +26,15 @@ public sealed class SiteFixture : IDisposable
         runDir = Path.Combine(Path.GetTempPath(), "talrodex-test-" + sitePort);
         Script("");
         BaseUrl = "http://127.0.0.1:" + sitePort + "/";
-        // The first request compiles the markup; wait for the start page.
+        // The first request compiles the markup; wait for the start page (nginx answers 502 until
+        // fastcgi-mono-server4 listens).
         for (int i = 0; i < 120; i++)
         {
             try
             {
                 if (new Browser(BaseUrl).Get("Default.aspx").Html.Contains("__VIEWSTATE")) return;
             }
-            catch (WebException) { }
+            catch (Exception) { }
             Thread.Sleep(1000);
         }
         throw new Exception("The site did not start: " + File.ReadAllText(Path.Combine(runDir, "fastcgi.log")));
