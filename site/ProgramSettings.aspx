@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeBehind="ProgramSettings.cs" Inherits="ProgramSettings" Title="Program Settings" %>
+<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeBehind="ProgramSettings.aspx.cs" Inherits="ProgramSettings" Title="Program Settings" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="MainContent" runat="server">
 <asp:Label ID="lblHeader" runat="server" settings_key="ProgramSet_LblHeader" Text="Program Settings" Font-Bold="true" />
 <asp:UpdatePanel ID="UpdatePanel1" runat="server">

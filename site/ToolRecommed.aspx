@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeBehind="ToolRecommend.aspx__justCoding__2_.cs" Inherits="ToolRecommed" Title="Tool Recommendation" %>
+<%@ Page Language="C#" MasterPageFile="~/CNCMaster.master" AutoEventWireup="true" CodeBehind="ToolRecommed.aspx.cs" Inherits="ToolRecommed" Title="Tool Recommendation" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="MainContent" Runat="Server">
 <div style="padding: 10px;">
     <table>
