@@ -10,9 +10,9 @@ using Classes.Utilities;
 public partial class MainMenu : System.Web.UI.Page
 {
 
-    #region formation
+    #region Environment
 
-    #region ctl
+    #region Environment scripts
     /// <summary>
     /// В mainmenu.aspx.cs добавил дерективу определения окружения в файле и, соотвественно, обернул весь java script в нем в нее.
     /// </summary>
@@ -46,7 +46,7 @@ public partial class MainMenu : System.Web.UI.Page
         Logger.GetFileLog("Application envronment is being checked!");
         EnvrSelect();
 
-        #region contrl_ANVR_LOG; 
+        #region Layout scripts
 
         Response.Write(Classes.General.Functions.FileToString("AppCode/resx/iWeb.js"));
         Response.Write(Classes.General.Functions.FileToString("AppCode/resx/Layout/wb_functions.js"));
@@ -56,7 +56,7 @@ public partial class MainMenu : System.Web.UI.Page
         #endregion
 
         // Keeps windows from opening multiple times 
-        #region control_b_req;
+        #region Session reset
         if (!IsPostBack)
         {
             Session["AddedMachine"] = "";
@@ -69,7 +69,7 @@ public partial class MainMenu : System.Web.UI.Page
             // Reset the language. 
             Session["Localization"] = "EN_US";
 
-            #region contrl_cookies_Banck_Doc_Patch;
+            #region Cookies
             string Site;
 
             //Reset our EULA Acceptance

@@ -415,13 +415,13 @@ public partial class NewCatalog : Page
                     // stays null, no grid is rebound, and the grid keeps its previous rows.
                     if (this.clsUserDetails.ThreadProfileId == 1 || this.clsUserDetails.ThreadProfileId == 2 || this.clsUserDetails.ThreadProfileId == 3 || this.clsUserDetails.ThreadProfileId == 7)
                     {
-                        ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIoolsQuery(this.clsUserDetails, 8);
+                        ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.clsUserDetails, 8);
                     }
                     break;
                 case "MTIF":
                     if (this.clsUserDetails.ThreadProfileId == 1 || this.clsUserDetails.ThreadProfileId == 2 || this.clsUserDetails.ThreadProfileId == 14 || this.clsUserDetails.ThreadProfileId == 13)
                     {
-                        ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIoolsQuery(this.clsUserDetails, 17);
+                        ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.clsUserDetails, 17);
                     }
                     break;
                 case "MTQ":
@@ -518,7 +518,7 @@ public partial class NewCatalog : Page
         {
             if(this.clsUserDetails.ThreadProfileId==1 ||this.clsUserDetails.ThreadProfileId==2||this.clsUserDetails.ThreadProfileId==3 || this.clsUserDetails.ThreadProfileId == 7)
             {
-                ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIoolsQuery(this.clsUserDetails, 8);
+                ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.clsUserDetails, 8);
             }
             else
             {
@@ -529,7 +529,7 @@ public partial class NewCatalog : Page
         {
             if(this.clsUserDetails.ThreadProfileId==1 ||this.clsUserDetails.ThreadProfileId==2||this.clsUserDetails.ThreadProfileId==14||this.clsUserDetails.ThreadProfileId==13)
             {
-                ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIoolsQuery(this.clsUserDetails, 17);
+                ToolQuery = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.clsUserDetails, 17);
             }
             else
             {

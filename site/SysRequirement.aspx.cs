@@ -228,71 +228,71 @@ public class SysRequirement : System.Web.UI.Page
     {
         // Cleared first so the box stays empty when no row matches.
         txtOptCNCProgNumber.Text = "";
-        string sProgro = "SELECT PROGRAM_NAME";
-        sProgro += " FROM FANUC";
-        sProgro += " WHERE";
+        string sProgramQuery = "SELECT PROGRAM_NAME";
+        sProgramQuery += " FROM FANUC";
+        sProgramQuery += " WHERE";
         
         //**direction
         if (cmbRLhand.SelectedIndex == 0) //right hand
-            sProgro += " DIRECTION='RH'";
+            sProgramQuery += " DIRECTION='RH'";
         else //left hand
-            sProgro += " DIRECTION='LH'";
+            sProgramQuery += " DIRECTION='LH'";
 
         //**cutting direction
         if (cmbCuttDir.SelectedIndex == 0) //climb
-            sProgro += " AND METHOD='CLIMB'";
+            sProgramQuery += " AND METHOD='CLIMB'";
         else //conventional
-            sProgro += " AND METHOD='CONVENTIONAL'";
+            sProgramQuery += " AND METHOD='CONVENTIONAL'";
 
         //**rotation
         switch (cmbCncControl.SelectedValue)
         {
             case "1":
-                sProgro += " AND ROTATION='1'";
+                sProgramQuery += " AND ROTATION='1'";
                 break;
             case "2":
-                sProgro += " AND ROTATION='2'";
+                sProgramQuery += " AND ROTATION='2'";
                 break;
             case "3":
-                sProgro += " AND ROTATION='3'";
+                sProgramQuery += " AND ROTATION='3'";
                 break;
             case "4":
-                sProgro += " AND ROTATION='4'";
+                sProgramQuery += " AND ROTATION='4'";
                 break;
             case "5":
-                sProgro += " AND ROTATION='5'";
+                sProgramQuery += " AND ROTATION='5'";
                 break;
             case "6":
-                sProgro += " AND ROTATION='6'";
+                sProgramQuery += " AND ROTATION='6'";
                 break;
             case "7":
-                sProgro += " AND ROTATION='7'";
+                sProgramQuery += " AND ROTATION='7'";
                 break;
             case "8":
-                sProgro += " AND ROTATION='8'";
+                sProgramQuery += " AND ROTATION='8'";
                 break;
             case "9":
-                sProgro += " AND ROTATION='9'";
+                sProgramQuery += " AND ROTATION='9'";
                 break;
             case "10":
-                sProgro += " AND ROTATION='10'";
+                sProgramQuery += " AND ROTATION='10'";
                 break;
             case "11":
-                sProgro += " AND ROTATION='11'";
+                sProgramQuery += " AND ROTATION='11'";
                 break;
             case "12":
-                sProgro += " AND ROTATION='12'";
+                sProgramQuery += " AND ROTATION='12'";
                 break;
             case "13":
-                sProgro += " AND ROTATION='13'";
+                sProgramQuery += " AND ROTATION='13'";
                 break;
         }
 
         //**in/ex
-        sProgro += " AND IN_EX='" + UserThreadDetail.InEx + "'";
+        sProgramQuery += " AND IN_EX='" + UserThreadDetail.InEx + "'";
 
         //**par/con
-        sProgro += " AND THREAD='" + UserThreadDetail.ParallelConical + "'";
+        sProgramQuery += " AND THREAD='" + UserThreadDetail.ParallelConical + "'";
 
 
         // Gives SelPic a default so btnNext_Click can always call ToString on it.
@@ -302,8 +302,8 @@ public class SysRequirement : System.Web.UI.Page
         // control 13 has no rows of its own in this table.
         if (UserThreadDetail.FamilyId == 8 && cmbCncControl.SelectedValue == "13")
         {
-            sProgro += " AND FamilyId=8";
-            sProgro = sProgro.Replace("ROTATION='13'", "ROTATION='10'");
+            sProgramQuery += " AND FamilyId=8";
+            sProgramQuery = sProgramQuery.Replace("ROTATION='13'", "ROTATION='10'");
         }
         else if ((UserThreadDetail.FamilyId == 3 && UserThreadDetail.InEx != "EX") ||
             UserThreadDetail.FamilyId == 7 ||
@@ -312,26 +312,26 @@ public class SysRequirement : System.Web.UI.Page
             UserThreadDetail.FamilyId == 10 ||
             UserThreadDetail.FamilyId == 17)
         {
-            sProgro += " AND FamilyId=" + UserThreadDetail.FamilyId;
+            sProgramQuery += " AND FamilyId=" + UserThreadDetail.FamilyId;
         }
         else if (UserThreadDetail.FamilyId == 16)
         {
-            sProgro += " AND FamilyId=7";//16=7
+            sProgramQuery += " AND FamilyId=7";//16=7
         }
         else if(UserThreadDetail.FamilyId == 13)
         {
-            sProgro += " AND FamilyId=8";//13=8
+            sProgramQuery += " AND FamilyId=8";//13=8
         }
         else if ((UserThreadDetail.FamilyId == 3 && UserThreadDetail.InEx == "EX"))
         {
-            sProgro += " AND FamilyId=8";
+            sProgramQuery += " AND FamilyId=8";
         }
            else
         { 
-            sProgro += " AND FamilyId<>3 AND FamilyId<>7 AND FamilyId<>8 AND FamilyId<>11 AND FamilyId<>10 AND FamilyId<>17";
+            sProgramQuery += " AND FamilyId<>3 AND FamilyId<>7 AND FamilyId<>8 AND FamilyId<>11 AND FamilyId<>10 AND FamilyId<>17";
         }
         // ** produce the string**
-        UserThreadDetail.OptionalCNCProgName = dataFunction.bringVal(sProgro);
+        UserThreadDetail.OptionalCNCProgName = dataFunction.bringVal(sProgramQuery);
 
         txtOptCNCProgNumber.Text = UserThreadDetail.OptionalCNCProgName;
     }

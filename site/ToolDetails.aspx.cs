@@ -753,11 +753,11 @@ public partial class ToolDetails : System.Web.UI.Page
             if (clsUserDetails.FamilyId == 4 || clsUserDetails.FamilyId == 9 || clsUserDetails.FamilyId == 10 || clsUserDetails.FamilyId == 11)
             {
                 string ordCode = string.Empty;
-                string TableName;
+                string insertQuery;
                 // The first insert that fits the holder decides the direction boxes.
-                TableName = "SELECT a.MillToolsInserts_OrderingCode as [Ordering Code] FROM MillToolsInserts a ,MillToolsHolder b WHERE a.MillToolsInserts_A = b.MillToolsHolder_A AND MillToolsHolder_OrderingCode = ?";
+                insertQuery = "SELECT a.MillToolsInserts_OrderingCode as [Ordering Code] FROM MillToolsInserts a ,MillToolsHolder b WHERE a.MillToolsInserts_A = b.MillToolsHolder_A AND MillToolsHolder_OrderingCode = ?";
                 OleDbConnection conn = myLornedorClassLibrary.Data.ConnectTODB.OpenConn();
-                OleDbCommand cmd = new OleDbCommand(TableName, conn);
+                OleDbCommand cmd = new OleDbCommand(insertQuery, conn);
                 cmd.Parameters.AddWithValue("?", clsUserDetails.OrderCode ?? string.Empty);
                 ordCode = Convert.ToString(cmd.ExecuteScalar());
                 OleDbCommand cmd2 = new OleDbCommand(" SELECT MillToolsInserts_In_Ex FROM MillToolsInserts WHERE MillToolsInserts_OrderingCode = ?", conn);

@@ -44,7 +44,7 @@ public partial class ToolRecommed : System.Web.UI.Page
     private System.Data.DataSet set9;
     private System.Data.DataView view1;
 
-    private int toosFamilyNum;
+    private int toolsFamilyNum;
     private System.Data.DataSet dsToolsFamily;
 
      
@@ -187,9 +187,9 @@ public partial class ToolRecommed : System.Web.UI.Page
                 threadsReader.Close();
                 cmbThread.Items.Insert(0, new ListItem("", "-1"));
             }
-            // The row count of the tool families goes into toosFamilyNum.
+            // The row count of the tool families goes into toolsFamilyNum.
             dsToolsFamily = DtSet.FillDtSet("SELECT ToolsFamily_Id from ToolsFamily", "ToolFamilyTypes");
-            toosFamilyNum = dsToolsFamily.Tables["ToolFamilyTypes"].Rows.Count;
+            toolsFamilyNum = dsToolsFamily.Tables["ToolFamilyTypes"].Rows.Count;
 
             // Clears every dependent row and value, so the page starts from a blank chain before
             // any saved selection is restored.
@@ -770,8 +770,8 @@ public partial class ToolRecommed : System.Web.UI.Page
 
                                 else
                                 {
-                                    // select from MTIoolsQuery
-                                    currentToolsFamilyDataSet = DtSet.FillDtSet(ToolFamiliesSelectionMethods.SelectMTIoolsQuery(this.UserSelection, 8), "MTITools");
+                                    // select from MTIToolsQuery
+                                    currentToolsFamilyDataSet = DtSet.FillDtSet(ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.UserSelection, 8), "MTITools");
                                     if (currentToolsFamilyDataSet != null && currentToolsFamilyDataSet.Tables["MTITools"].Rows.Count > 0)
                                     {
                                         ok = true;
@@ -780,7 +780,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                                     else
                                     {
                                         // select from MTIF2ToolsQuery
-                                        currentToolsFamilyDataSet = DtSet.FillDtSet(ToolFamiliesSelectionMethods.SelectMTIoolsQuery(this.UserSelection, 17), "MTIFTools");
+                                        currentToolsFamilyDataSet = DtSet.FillDtSet(ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.UserSelection, 17), "MTIFTools");
                                         if (currentToolsFamilyDataSet != null && currentToolsFamilyDataSet.Tables["MTIFTools"].Rows.Count > 0)
                                         {
                                             ok = true;
@@ -806,7 +806,7 @@ public partial class ToolRecommed : System.Web.UI.Page
 
                                                 else
                                                 {
-                                                    Dictionary<string, double> Trig_Caut_VAD_List = new Dictionary<string, double>();
+                                                    Dictionary<string, double> dicOut = new Dictionary<string, double>();
                                                     // select from SRTools
                                                     DataTable checkForExistSRTools = ToolFamiliesSelectionMethods.SelectSRToolsQuery(this.UserSelection);
                                                     if (checkForExistSRTools.Rows.Count > 0)
@@ -816,8 +816,8 @@ public partial class ToolRecommed : System.Web.UI.Page
 
                                                     else
                                                     {
-                                                         DataTable exitologic = ToolFamiliesSelectionMethods.SelectDTRorCMTToolsQuery(this.UserSelection, "13", ref Trig_Caut_VAD_List);
-                                                        if (exitologic.Rows.Count > 0)
+                                                         DataTable checkForExistDTRTools = ToolFamiliesSelectionMethods.SelectDTRorCMTToolsQuery(this.UserSelection, "13", ref dicOut);
+                                                        if (checkForExistDTRTools.Rows.Count > 0)
                                                         {
                                                             ok = true;
                                                         }

@@ -791,7 +791,7 @@ Namespace Data
         ''' capped by a computed maximum. Pitch must fall in a range, length of cut must reach the
         ''' thread length, and internal threads bound Tools_dth by the diameter.
         ''' </summary>
-        Public Function SelectMTIoolsQuery(ByVal clsUserDetails As UserThreadDetails, ByVal mToolProf As Integer) As String
+        Public Function SelectMTIToolsQuery(ByVal clsUserDetails As UserThreadDetails, ByVal mToolProf As Integer) As String
 
             Dim tmpQuery As String = Nothing
 

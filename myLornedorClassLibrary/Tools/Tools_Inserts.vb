@@ -442,7 +442,7 @@ nextItem:
         ''' MillToolsInserts_Pitch, so the caller must join the insert table or replace that token.
         ''' </summary>
         Public Function MTH_D(ByVal ProfId As Integer, ByVal FamilId As String, ByVal mmORinch As String, ByVal UserDiameter As Double, ByVal Pitch As Double, ByVal INEX As String) As String()
-            Dim strHolderName, strHolderDi As String
+            Dim strHolderCondition, strHolderDi As String
             If mmORinch = "mm" Then
                 Select Case ProfId
                     Case 1, 10, 13
@@ -452,35 +452,35 @@ nextItem:
                         ' >= user, others give 19.4 <= user.
                         If FamilId = "10" Then
                             strHolderDi = " MillToolsHolder_D-(1.0*MillToolsInserts_Pitch) AS DTH "
-                            strHolderName = " MillToolsHolder_D-(1.0*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                            strHolderCondition = " MillToolsHolder_D-(1.0*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                         Else
                             strHolderDi = " MillToolsHolder_D+(1.7*MillToolsInserts_Pitch) AS DTH "
-                            strHolderName = " MillToolsHolder_D+(1.7*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                            strHolderCondition = " MillToolsHolder_D+(1.7*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                         End If
                     Case Else
                         If FamilId = "10" Then
                             strHolderDi = " MillToolsHolder_D-(25.4/MillToolsInserts_Pitch) AS DTH "
-                            strHolderName = " MillToolsHolder_D-(25.4/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                            strHolderCondition = " MillToolsHolder_D-(25.4/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                         Else
                             ' Family 13 uses its own constant for profile 2 at 7 TPI and profile 7
                             ' at 14 TPI, for internal threads only.
                             If FamilId = "13" Then
                                 If ProfId = 2 AndAlso Pitch = 7 AndAlso INEX = "IN" Then
                                     strHolderDi = " MillToolsHolder_D+(27.43/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(27.43/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(27.43/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                                 ElseIf ProfId = 7 AndAlso Pitch = 14 AndAlso INEX = "IN" Then
                                     strHolderDi = " MillToolsHolder_D+(32.51/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(32.51/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(32.51/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                                 Else
                                     strHolderDi = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
 
                                 End If
                             Else
 
                                 ' For example, D 16 at 16 TPI gives 16 + 43.18 / 16 = 18.70.
                                 strHolderDi = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) AS DTH "
-                                strHolderName = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                strHolderCondition = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                             End If
                         End If
                 End Select
@@ -490,47 +490,47 @@ nextItem:
                     Case 1, 10, 13
                         If FamilId = "10" Then
                             strHolderDi = " MillToolsHolder_D-(0.0394*MillToolsInserts_Pitch) AS DTH "
-                            strHolderName = " MillToolsHolder_D-(0.0394*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                            strHolderCondition = " MillToolsHolder_D-(0.0394*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                         Else
                             strHolderDi = " MillToolsHolder_D+(0.0669*MillToolsInserts_Pitch) AS DTH "
-                            strHolderName = " MillToolsHolder_D+(0.0669*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                            strHolderCondition = " MillToolsHolder_D+(0.0669*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                         End If
                     Case Else
                         If FamilId = "10" Then
                             strHolderDi = " MillToolsHolder_D-(1.0/MillToolsInserts_Pitch) AS DTH "
-                            strHolderName = " MillToolsHolder_D-(1.0/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                            strHolderCondition = " MillToolsHolder_D-(1.0/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                         Else
                             If FamilId = "13" Then
                                 If ProfId = 2 AndAlso Pitch = 7 AndAlso INEX = "IN" Then
                                     strHolderDi = " MillToolsHolder_D+(1.08/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(1.08/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(1.08/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                                 ElseIf ProfId = 7 AndAlso Pitch = 14 AndAlso INEX = "IN" Then
                                     strHolderDi = " MillToolsHolder_D+(1.28/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(1.28/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(1.28/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                                 ElseIf ProfId = 2 AndAlso Pitch = 8 Then
                                     strHolderDi = " MillToolsHolder_D+(1.51/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(1.51/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(1.51/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                                 ElseIf ProfId = 2 Then
                                     strHolderDi = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
 
                                 Else
                                     strHolderDi = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) AS DTH "
-                                    strHolderName = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                    strHolderCondition = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
 
                                 End If
                             Else
 
                                 strHolderDi = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) AS DTH "
-                                strHolderName = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                                strHolderCondition = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                             End If
                         End If
                 End Select
 
             End If
-            ' strHolderName and strHolderDi are set on every branch, so neither element is ever
+            ' strHolderCondition and strHolderDi are set on every branch, so neither element is ever
             ' Nothing.
-            Return New String(1) {strHolderName, strHolderDi}
+            Return New String(1) {strHolderCondition, strHolderDi}
         End Function
 
         ''' <summary>
@@ -543,7 +543,7 @@ nextItem:
             Dim myQuery As String
             Dim myQueryC As String
             Dim strHolderDi As String
-            Dim strHolderName As String
+            Dim strHolderCondition As String
             myQuery = "SELECT DISTINCT "
             myQuery += " MillToolsHolder_OrderingCode, MillToolsHolder_D1, MillToolsHolder_L, MillToolsHolder_A, MillToolsHolder_ToolsFamily_Id, "
             Dim myGet As String = " FROM MillToolsHolder "
@@ -579,19 +579,19 @@ nextItem:
                 If ProfileId = 1 OrElse ProfileId = 10 Then
                     If FamilyId = "10" Then
                         strHolderDi = " MillToolsHolder_D-(1.0*MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D-(1.0*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D-(1.0*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                     Else
                         strHolderDi = " MillToolsHolder_D+(1.7*MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D+(1.7*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D+(1.7*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                     End If
 
                 Else
                     If FamilyId = "10" Then
                         strHolderDi = " MillToolsHolder_D-(25.4/MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D-(25.4/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D-(25.4/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                     Else
                         strHolderDi = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D+(43.18/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                     End If
                 End If
 
@@ -599,19 +599,19 @@ nextItem:
                 If ProfileId = 1 OrElse ProfileId = 10 Then
                     If FamilyId = "10" Then
                         strHolderDi = " MillToolsHolder_D-(0.0394*MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D-(0.0394*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D-(0.0394*MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                     Else
                         strHolderDi = " MillToolsHolder_D+(0.0669*MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D+(0.0669*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D+(0.0669*MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                     End If
 
                 Else
                     If FamilyId = "10" Then
                         strHolderDi = " MillToolsHolder_D-(1.0/MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D-(1.0/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D-(1.0/MillToolsInserts_Pitch) >= " & CType(UserDiameter, String).Replace(",", ".")
                     Else
                         strHolderDi = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) AS DTH "
-                        strHolderName = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
+                        strHolderCondition = " MillToolsHolder_D+(1.7/MillToolsInserts_Pitch) <= " & CType(UserDiameter, String).Replace(",", ".")
                     End If
                 End If
 
@@ -619,10 +619,10 @@ nextItem:
             ' The diameter filter applies to internal threads and to every family 10 query,
             ' including external ones.
             If InEx = "IN" OrElse FamilyId = "10" Then
-                myQueryC &= " AND " & strHolderName
+                myQueryC &= " AND " & strHolderCondition
             End If
             If (ProfileId = 8 OrElse ProfileId = 9) AndAlso FamilyId = "4" Then
-                myQueryC &= " AND " & strHolderName
+                myQueryC &= " AND " & strHolderCondition
             End If
 
             ' Reader columns: 0 code, 1 D1, 2 L, 3 A, 4 family id, 5 DTH, 6 insert ordering code.

@@ -43,7 +43,7 @@ Public Class CatalogueTests
                     Case "EMT" : sql = SelectEMTToolsQuery(u)
                     Case "MMT" : sql = SelectMMTToolsQuery(u)
                     Case "DMT" : sql = SelectDMTToolsQuery(u, 16)
-                    Case Else : sql = SelectMTIoolsQuery(u, 8)
+                    Case Else : sql = SelectMTIToolsQuery(u, 8)
                 End Select
                 tbl = DtSet.FillDtSet(sql, "tools").Tables("tools")
         End Select
