@@ -181,7 +181,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
         {
             // The image is shown as "<picNo>_pic.jpg". btnDrawing_Click switches between this file
             // and "<picNo>_draw.jpg".
-            imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_pic.jpg";
+            imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo + "_pic.jpg";
             btnDrawing.ImageUrl = "Graphics_Data/btns/eng/draw_R.gif";
         }
     }
@@ -265,11 +265,11 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             if (iFamilyId == 8)
             {
                 // For family 8 the diameter shown as D1 is taken from Tools_d.
-                tool.Tools_dm = Convert.ToDouble(tool.Tools_d);
+                tool.Tools_dm = tool.Tools_d;
             }
             if (tool.Tools_OrderingCode != null)
             {
-                txtOrderCode.Text = tool.Tools_OrderingCode.ToString();
+                txtOrderCode.Text = tool.Tools_OrderingCode;
                 if ((tools.UserThreadDetails.e_Product_mmORinch.inch == UserThreadDetail.Product_mmORinch))
                 {
                     // For these ordering codes the dimensions are stored in mm even on an inch
@@ -284,7 +284,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
                         && !tool.Tools_OrderingCode.Contains("ISO")))
                     {
                         txtL.Text = Math.Round((tool.Tools_LL / 25.4), 2).ToString();
-                        txtD1.Text = Math.Round((Convert.ToDouble(tool.Tools_d) / 25.4), 2).ToString();
+                        txtD1.Text = Math.Round((tool.Tools_d / 25.4), 2).ToString();
                         txtD.Text = Math.Round((tool.Tools_DD / 25.4), 2).ToString();
                         TxtLOCl.Text = Math.Round((tool.Tools_l / 25.4), 2).ToString();
                     }
@@ -339,7 +339,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             toolholder.getDetails(str_OrderCode);
             if (toolholder.MillToolsHolder_OrderingCode != null)
             {
-                txtOrderCode.Text = toolholder.MillToolsHolder_OrderingCode.ToString();
+                txtOrderCode.Text = toolholder.MillToolsHolder_OrderingCode;
                 if ((tools.UserThreadDetails.e_Product_mmORinch.inch == UserThreadDetail.Product_mmORinch))
                 {
                     txtL.Text = toolholder.MillToolsHolder_L.ToString();
@@ -995,7 +995,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
                 //convert vf back to mm
                 UserThreadDetail.CycleTime =
                     CycleTime(UserThreadDetail.ThreadOD_mm,
-                    Convert.ToDouble(mainFun.CMm(Convert.ToDouble(txtCD_Vf.Text))));
+                    mainFun.CMm(Convert.ToDouble(txtCD_Vf.Text)));
             }
         }
     }
@@ -1185,30 +1185,30 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             UserThreadDetail.Machinability = cmbMachinability.SelectedIndex;
             // Maps the grade list value to a carbide grade. Value "4" gives IC908 for family 9 and
             // IC908KP for other families.
-            if (cmbMT.SelectedValue.ToString() == "4")
+            if (cmbMT.SelectedValue == "4")
             {
                 if (UserThreadDetail.FamilyId == 9)
                     UserThreadDetail.MaterialCarbideGrade = tools.UserThreadDetails.e_MaterialCarbideGrade.IC908;
                 else
                     UserThreadDetail.MaterialCarbideGrade = tools.UserThreadDetails.e_MaterialCarbideGrade.IC908KP;
             }
-            else if (cmbMT.SelectedValue.ToString() == "2")
+            else if (cmbMT.SelectedValue == "2")
             {
                 UserThreadDetail.MaterialCarbideGrade = tools.UserThreadDetails.e_MaterialCarbideGrade.IC907;
             }
-            else if (cmbMT.SelectedValue.ToString() == "1")
+            else if (cmbMT.SelectedValue == "1")
             {
                 UserThreadDetail.MaterialCarbideGrade = tools.UserThreadDetails.e_MaterialCarbideGrade.IC908KR1;
             }
-            else if (cmbMT.SelectedValue.ToString() == "3")
+            else if (cmbMT.SelectedValue == "3")
             {
                 UserThreadDetail.MaterialCarbideGrade = tools.UserThreadDetails.e_MaterialCarbideGrade.IC908;
             }
-            else if (cmbMT.SelectedValue.ToString() == "5")
+            else if (cmbMT.SelectedValue == "5")
             {
                 UserThreadDetail.MaterialCarbideGrade = tools.UserThreadDetails.e_MaterialCarbideGrade.IC928;
             }
-            else if (cmbMT.SelectedValue.ToString() == "6")
+            else if (cmbMT.SelectedValue == "6")
             {
                 UserThreadDetail.MaterialCarbideGrade = tools.UserThreadDetails.e_MaterialCarbideGrade.IC997;
             }
@@ -1231,14 +1231,14 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             {
                 UserThreadDetail.CNC_CuttingData_mmORinch = tools.UserThreadDetails.e_Product_mmORinch.mm;
                 UserThreadDetail.VfMM = valVf;
-                UserThreadDetail.VcMM = (int)Convert.ToDouble(valVC);
+                UserThreadDetail.VcMM = (int)valVC;
                 UserThreadDetail.FzMM = valFZ;
             }
             else
             {
                 UserThreadDetail.CNC_CuttingData_mmORinch = tools.UserThreadDetails.e_Product_mmORinch.inch;
                 UserThreadDetail.VfMM = valVf * 25.4;
-                UserThreadDetail.VcMM  = (int)Convert.ToDouble(valVC / 3.2808);
+                UserThreadDetail.VcMM  = (int)(valVC / 3.2808);
                 UserThreadDetail.FzMM = valFZ * 25.4;
             }
         }
@@ -1347,7 +1347,7 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
             if (whichRbtisPress == "mm")
             {
                 UserThreadDetail.CycleTime = CycleTime(Convert.ToDouble(txtCD_Vf.Text));
-                prop_CT = Convert.ToDouble(UserThreadDetail.CycleTime.ToString());
+                prop_CT = UserThreadDetail.CycleTime;
                 prop_vf = Convert.ToDouble(txtCD_Vf.Text);
 
             }
@@ -1663,14 +1663,14 @@ public partial class CNCPost : System.Web.UI.Page, IRequiresSessionState
     {
         // Toggles only when the current URL matches one of the two expected names. Any other URL
         // is left unchanged.
-        if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_pic.jpg")
+        if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo + "_pic.jpg")
         {
-            this.imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_draw.jpg";
+            this.imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo + "_draw.jpg";
             this.btnDrawing.ImageUrl = "Graphics_Data/btns/eng/pict_R.gif";
         }
-        else if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_draw.jpg")
+        else if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo + "_draw.jpg")
         {
-            this.imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_pic.jpg";
+            this.imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo + "_pic.jpg";
             this.btnDrawing.ImageUrl = "Graphics_Data/btns/eng/draw_R.gif";
         }
         Utilities.ApplyImageHover(this.btnDrawing);

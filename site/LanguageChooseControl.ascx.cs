@@ -134,7 +134,7 @@ public partial class LanguageChoose : System.Web.UI.UserControl
                 // between paragraphs.
                 if (lines[i].Length > 4)
                 {
-                    txtEULA.Text += lines[i].ToString().Trim() + Environment.NewLine + Environment.NewLine;
+                    txtEULA.Text += lines[i].Trim() + Environment.NewLine + Environment.NewLine;
                 }
             }
             // Removes the trailing double newline left after the last paragraph.

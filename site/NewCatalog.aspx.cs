@@ -256,7 +256,7 @@ public partial class NewCatalog : Page
 
         // FillDtSet may return null; the grid is then bound to null and shows no rows.
         DataSet ds = myLornedorClassLibrary.Data.DtSet.FillDtSet(ToolQuery, "SelectedTools");
-        DataTable dt = null; ;
+        DataTable dt = null;
         if (ds != null)
         {
             dt = ds.Tables[0];
@@ -311,7 +311,7 @@ public partial class NewCatalog : Page
                 // From tool recommendation a tool needs a numeric insert size in column 4. Only
                 // then are the client-side click handlers removed, letting the two buttons post
                 // back.
-                if (!Microsoft.VisualBasic.Information.IsNumeric(dgv.SelectedRow.Cells[4].Text.ToString())) {
+                if (!Microsoft.VisualBasic.Information.IsNumeric(dgv.SelectedRow.Cells[4].Text)) {
                     MessageBox.Show("you must choose a tool with insert size value in order to proceed");
                 }
                 else {
@@ -435,26 +435,22 @@ public partial class NewCatalog : Page
             // These families return a DataTable rather than query text, so they bypass ToolQuery.
             if (selectedFamilyDescriptionStr == "SR")
             {
-                DataTable dt = null;
-                dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRToolsQuery(clsUserDetails);
+                DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRToolsQuery(clsUserDetails);
                 PopulateDataTableToDataGrid(this.clsUserDetails.Product_mmORinch, dt);
             }
             else if (selectedFamilyDescriptionStr == "SRH")
             {
-                DataTable dt = null;
-                dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRHToolsQuery(clsUserDetails);
+                DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRHToolsQuery(clsUserDetails);
                 PopulateDataTableToDataGrid(this.clsUserDetails.Product_mmORinch, dt);
             }
             else if (selectedFamilyDescriptionStr == "SLE")
             {
-                DataTable dt = null;
-                dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSLEToolsQuery(clsUserDetails);
+                DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSLEToolsQuery(clsUserDetails);
                 PopulateDataTableToDataGrid(this.clsUserDetails.Product_mmORinch, dt);
             }
             else if (selectedFamilyDescriptionStr == "SRS")
             {
-                DataTable dt = null;
-                dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRSToolsQuery(clsUserDetails);
+                DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRSToolsQuery(clsUserDetails);
                 PopulateDataTableToDataGrid(this.clsUserDetails.Product_mmORinch, dt);
             }
             else if (selectedFamilyDescriptionStr == "DTR")
@@ -543,8 +539,7 @@ public partial class NewCatalog : Page
 
         if (cmbToolFamilies.SelectedIndex == SR)
         {
-            DataTable dt = null;
-            dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRToolsQuery(clsUserDetails);
+            DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRToolsQuery(clsUserDetails);
             if (dt.Rows.Count <= 0)
                 return false;
             else
@@ -552,8 +547,7 @@ public partial class NewCatalog : Page
         }
         else if (cmbToolFamilies.SelectedIndex == SRH)
         {
-            DataTable dt = null;
-            dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRHToolsQuery(clsUserDetails);
+            DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRHToolsQuery(clsUserDetails);
             if (dt.Rows.Count <= 0)
                 return false;
             else
@@ -561,8 +555,7 @@ public partial class NewCatalog : Page
         }
         else if (cmbToolFamilies.SelectedIndex == SLE)
         {
-            DataTable dt = null;
-            dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSLEToolsQuery(clsUserDetails);
+            DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSLEToolsQuery(clsUserDetails);
 
             // SLE is never offered for internal threads ("IN"), whatever rows the query returns.
             if (clsUserDetails.InEx == "IN")
@@ -572,15 +565,13 @@ public partial class NewCatalog : Page
         }
         else if (cmbToolFamilies.SelectedIndex == SRS)
         {
-            DataTable dt = null;
-            dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRSToolsQuery(clsUserDetails);
+            DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectSRSToolsQuery(clsUserDetails);
             if (dt.Rows.Count <= 0)
                 return false;
         }
         else if (cmbToolFamilies.SelectedIndex == DTR)
         {
-            DataTable dt = null;
-            dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectDTRorCMTToolsQuery(clsUserDetails, "13", ref dicOut);
+            DataTable dt = myLornedorClassLibrary.Data.ToolFamiliesSelectionMethods.SelectDTRorCMTToolsQuery(clsUserDetails, "13", ref dicOut);
             if (dt.Rows.Count <= 0)
                 return false;
         }

@@ -152,7 +152,7 @@ public class ProgramSettings : System.Web.UI.Page, System.Web.SessionState.IRequ
             if (!IsPostBack)
             {
                 //writing the default value of the Combined drop down base on the excel 
-                double tpi = Convert.ToDouble(UserThreadDetail.Tpi);
+                double tpi = UserThreadDetail.Tpi;
                 // For profiles 1 and 10, Tpi already holds the pitch in mm. Others convert threads
                 // per inch to mm, e.g. 16 TPI gives 25.4/16 = 1.5875.
                 if (UserThreadDetail.ThreadProfileId != 1 && UserThreadDetail.ThreadProfileId != 10)

@@ -383,7 +383,7 @@ public partial class ToolDetails : System.Web.UI.Page
                                 // ParseData fills toolsTable again for each mapping row, and null
                                 // entries are skipped. Each entry kept is the ordering code,
                                 // in/ex, mm pitch and TPI, in that order.
-                                k.ParseData((object)MTH_OrderingCodeDataRow[0], (object)MTH_OrderingCodeDataRow[1], mmORinch, dParentLength, dParent_dfiToMax_MmORInch, clsUserDetails.ThreadProfileId,
+                                k.ParseData(MTH_OrderingCodeDataRow[0], MTH_OrderingCodeDataRow[1], mmORinch, dParentLength, dParent_dfiToMax_MmORInch, clsUserDetails.ThreadProfileId,
                                             clsUserDetails.Tpi, clsUserDetails.InEx, ref toolsTable);
                                 foreach (string[] newToolRecord in toolsTable)
                                 {
@@ -406,25 +406,24 @@ public partial class ToolDetails : System.Web.UI.Page
                                 {
                                     DataRow row = table.NewRow();
                                     int i2 = 0;
-                                    int j = 0;
                                     if (strarr == null)
                                         break;
                                     row[i2] = strarr[i2++];
-                                    row[j + i2] = strarr[i2++];
+                                    row[i2] = strarr[i2++];
                                     // An empty pitch field is shown as "-". The cell is written at
                                     // the same index as the field it was read from.
                                     if (strarr[i2] == string.Empty)
                                     {
-                                        row[j + i2++] = "-";
+                                        row[i2++] = "-";
                                     }
                                     else
-                                        row[j + i2] = strarr[i2++];
+                                        row[i2] = strarr[i2++];
                                     if (strarr[i2] == string.Empty)
                                     {
-                                        row[j + i2++] = "-";
+                                        row[i2++] = "-";
                                     }
                                     else
-                                        row[j + i2] = strarr[i2++];
+                                        row[i2] = strarr[i2++];
                                     
 
                                     table.Rows.Add(row);
@@ -975,9 +974,9 @@ public partial class ToolDetails : System.Web.UI.Page
     {
         // Toggles between the photo and the drawing by comparing the current URL. The side image
         // follows the same state, except for family 51, whose shank image is fixed.
-        if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_pic.jpg")
+        if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo + "_pic.jpg")
         {
-            imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_draw.jpg";
+            imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo + "_draw.jpg";
             btnDrawing.ImageUrl = "Graphics_Data/btns/eng/pict_R.gif";
             if (clsUserDetails.FamilyId != 51)
             {
@@ -991,7 +990,7 @@ public partial class ToolDetails : System.Web.UI.Page
                 }
                 else if (clsUserDetails.FamilyId == 13)
                 {
-                    string tempPictureNo = pictureNo.ToString().Substring(pictureNo.ToString().Length - 2);
+                    string tempPictureNo = pictureNo.Substring(pictureNo.Length - 2);
                     imgSima.ImageUrl = "~/Graphics_Data/toolPic/" + tempPictureNo + "_draw.jpg";
                 }
                 else
@@ -1001,9 +1000,9 @@ public partial class ToolDetails : System.Web.UI.Page
             }
 
         }
-        else if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_draw.jpg")
+        else if (imgToolPic.ImageUrl == "~/Graphics_Data/toolPic/" + pictureNo + "_draw.jpg")
         {
-            imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo.ToString() + "_pic.jpg";
+            imgToolPic.ImageUrl = "~/Graphics_Data/toolPic/" + pictureNo + "_pic.jpg";
             btnDrawing.ImageUrl = "Graphics_Data/btns/eng/draw_R.gif";
             if (clsUserDetails.FamilyId != 51)
             {
@@ -1017,7 +1016,7 @@ public partial class ToolDetails : System.Web.UI.Page
                 }
                 else if (clsUserDetails.FamilyId == 13)
                 {
-                    string tempPictureNo = pictureNo.ToString().Substring(pictureNo.ToString().Length - 2);
+                    string tempPictureNo = pictureNo.Substring(pictureNo.Length - 2);
                     imgSima.ImageUrl = "~/Graphics_Data/toolPic/" + tempPictureNo + "_pic.jpg";
                 }
                 else

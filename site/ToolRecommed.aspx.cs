@@ -402,7 +402,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                  }
 
                  // Converts from millimetres to inches. For example, 12.7 / 25.4 = 0.5.
-                 Dval = Convert.ToDouble(Dval) / 25.4;
+                 Dval = Dval / 25.4;
                  SetDiameterValue (Dval);
                  return;
              }
@@ -418,7 +418,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                      Dval = Convert.ToDouble(txtDiameter.Text.Replace(",", "."));
                  }
                  // Converts back from inches to millimetres. For example, 0.5 * 25.4 = 12.7.
-                 Dval = Convert.ToDouble(Dval) * 25.4;
+                 Dval = Dval * 25.4;
                  SetDiameterValue(Dval);
              }
          }
@@ -471,7 +471,7 @@ public partial class ToolRecommed : System.Web.UI.Page
                      Lval = Convert.ToDouble(txtLength.Text.Replace(",", "."));
                  }
                  
-                 Lval = Convert.ToDouble(Lval) * 25.4;
+                 Lval = Lval * 25.4;
                  SetLengthValue(Lval);
                  tblCatalogButton.Style["display"] = "";
              }
@@ -642,7 +642,7 @@ public partial class ToolRecommed : System.Web.UI.Page
             }
             else
             {
-                dblVal = (double)Dval;
+                dblVal = Dval;
             }
 
 
@@ -653,7 +653,7 @@ public partial class ToolRecommed : System.Web.UI.Page
             }
             else
             {
-                lngVal = (double)Lval;
+                lngVal = Lval;
             }
             double TPI = Convert.ToDouble(strTpi);
             // Quotes in the name are doubled so that the name stays inside its SQL string literal.
@@ -684,14 +684,14 @@ public partial class ToolRecommed : System.Web.UI.Page
             // always way in excel Dval = mm value
             if (rdbDlst.Items[1].Selected)
             {
-                UserSelection.ThreadOD_Inch = (double)Dval;
+                UserSelection.ThreadOD_Inch = Dval;
                 UserSelection.ThreadOD_mm = mainFun.CMm(Dval, 8);
                 UserSelection.ThreadODRbtn = UserThreadDetails.e_Product_mmORinch.inch;
             }
             else
             {
                 UserSelection.ThreadODRbtn = UserThreadDetails.e_Product_mmORinch.mm;
-                UserSelection.ThreadOD_mm = (double)Dval;
+                UserSelection.ThreadOD_mm = Dval;
                 UserSelection.ThreadOD_Inch = Math.Round(mainFun.CInch(Dval, 8), 3);
             }
 
@@ -706,7 +706,7 @@ public partial class ToolRecommed : System.Web.UI.Page
             {
 
                 UserSelection.Length_depthOfThreadRbtn = UserThreadDetails.e_Product_mmORinch.mm;
-                UserSelection.Length_depthOfThread_mm = (double)Lval;
+                UserSelection.Length_depthOfThread_mm = Lval;
                 UserSelection.Length_depthOfThread_Inch = Math.Round(mainFun.CInch(Lval, 8), 3);
             }
 
@@ -967,7 +967,7 @@ public partial class ToolRecommed : System.Web.UI.Page
             case "PG":
                 // The size value goes through ToSqlNumber, so a blank or non-numeric size matches
                 // no row.
-                strSQL = "SELECT TPI FROM ThreadDetails WHERE ThreadProfile_Id=" + GetThreadId(selectedThread) + " AND [Size]=" + ToSqlNumber(System.Convert.ToString(cmbSize.SelectedValue));
+                strSQL = "SELECT TPI FROM ThreadDetails WHERE ThreadProfile_Id=" + GetThreadId(selectedThread) + " AND [Size]=" + ToSqlNumber(cmbSize.SelectedValue);
                 FillCombo(cmbTPI, strSQL, "TPI", "TPI");
                 trThreadFormTPI.Visible = true;
                 trThreadFormInEx.Visible = true;
@@ -1055,9 +1055,9 @@ public partial class ToolRecommed : System.Web.UI.Page
             {
                 // For size-based standards, the diameter and length come from ThreadDetails in
                 // millimetres. The unit radios are set back to mm to match.
-                strSQL = "SELECT Diameter FROM ThreadDetails WHERE ThreadProfile_Id=" + GetThreadId(cmbThread.SelectedItem.Text) + " AND [Size]=" + ToSqlNumber(System.Convert.ToString(cmbSize.SelectedValue));
+                strSQL = "SELECT Diameter FROM ThreadDetails WHERE ThreadProfile_Id=" + GetThreadId(cmbThread.SelectedItem.Text) + " AND [Size]=" + ToSqlNumber(cmbSize.SelectedValue);
                 SetDiameterValue(Convert.ToDouble(dataFunction.bringVal(strSQL)));
-                strSQL = "SELECT Length FROM ThreadDetails WHERE ThreadProfile_Id=" + GetThreadId(cmbThread.SelectedItem.Text) + " AND [Size]=" + ToSqlNumber(System.Convert.ToString(cmbSize.SelectedValue));
+                strSQL = "SELECT Length FROM ThreadDetails WHERE ThreadProfile_Id=" + GetThreadId(cmbThread.SelectedItem.Text) + " AND [Size]=" + ToSqlNumber(cmbSize.SelectedValue);
                 SetLengthValue(Convert.ToDouble(dataFunction.bringVal(strSQL)));
                 rdbDlst.SelectedIndex = 0;
                 rdbLenlst.SelectedIndex = 0;
