@@ -770,7 +770,7 @@ public partial class ToolRecommed : System.Web.UI.Page
 
                                 else
                                 {
-                                    // select from MTIToolsQuery
+                                    // select from MTITools
                                     currentToolsFamilyDataSet = DtSet.FillDtSet(ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.UserSelection, 8), "MTITools");
                                     if (currentToolsFamilyDataSet != null && currentToolsFamilyDataSet.Tables["MTITools"].Rows.Count > 0)
                                     {
@@ -779,7 +779,7 @@ public partial class ToolRecommed : System.Web.UI.Page
 
                                     else
                                     {
-                                        // select from MTIF2ToolsQuery
+                                        // select from MTIFTools
                                         currentToolsFamilyDataSet = DtSet.FillDtSet(ToolFamiliesSelectionMethods.SelectMTIToolsQuery(this.UserSelection, 17), "MTIFTools");
                                         if (currentToolsFamilyDataSet != null && currentToolsFamilyDataSet.Tables["MTIFTools"].Rows.Count > 0)
                                         {
